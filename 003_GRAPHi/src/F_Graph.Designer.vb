@@ -1,0 +1,60 @@
+Partial Class F_Graph
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents CheckBch1U As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBch2U As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBch3U As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBch4U As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBch5U As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBch6U As System.Windows.Forms.CheckBox
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ButCh1XU As System.Windows.Forms.Button
+    Friend WithEvents ButCh6XU As System.Windows.Forms.Button
+    Friend WithEvents ButCh5XU As System.Windows.Forms.Button
+    Friend WithEvents ButCh4XU As System.Windows.Forms.Button
+    Friend WithEvents ButCh3XU As System.Windows.Forms.Button
+    Friend WithEvents ButCh2XU As System.Windows.Forms.Button
+    Friend WithEvents TimerFileLoad As System.Windows.Forms.Timer
+    Friend WithEvents ButAxCh1U As System.Windows.Forms.Button
+    Friend WithEvents ButAxCh6U As System.Windows.Forms.Button
+    Friend WithEvents ButAxCh5U As System.Windows.Forms.Button
+    Friend WithEvents ButAxCh4U As System.Windows.Forms.Button
+    Friend WithEvents ButAxCh3U As System.Windows.Forms.Button
+    Friend WithEvents ButAxCh2U As System.Windows.Forms.Button
+    Friend WithEvents SourceBox As System.Windows.Forms.ListBox
+    Friend WithEvents CMenuAxis As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CMaxFit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMaxEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMaxClrAllGuides As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMaxEditGuide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMaxSplitFit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMaxLock As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMsrc As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CMsrcToAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMsrcEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMsrcRename As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PicBoxChCol As System.Windows.Forms.PictureBox
+    Friend WithEvents CMaxAddGuide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CopyToClipboardCTRLCToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveToCTRLSToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents OpenWithExcelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CMaxSngXaxis As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents BtCh1 As System.Windows.Forms.Button
+    Friend WithEvents BtCh5 As System.Windows.Forms.Button
+    Friend WithEvents BtCh4 As System.Windows.Forms.Button
+    Friend WithEvents BtCh3 As System.Windows.Forms.Button
+    Friend WithEvents BtCh2 As System.Windows.Forms.Button
+    Friend WithEvents BtCh6 As System.Windows.Forms.Button
+    Friend WithEvents ToolStripEx1 As GRAPHi.ToolStripExtensions.ToolStripEx
+    Friend WithEvents ToolStripButton5 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton4 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+
+End Class
