@@ -44,7 +44,7 @@ Partial Public Class F_Graph
 
             Dim Session As New cSession
 
-            If Not Session.LoadFromFile(Me, SessionBrowser.Files.Item(0), False) Then
+            If Not Session.LoadFromFile(Me, SessionBrowser.Files(0), False) Then
 
                 MsgBox("Failed to load session!", MsgBoxStyle.Critical)
 
@@ -835,7 +835,7 @@ Partial Public Class F_Graph
 
             If SessionBrowser.SaveDialog(LastSession, True, "") Then
 
-                LastSession = SessionBrowser.Files.Item(0)
+                LastSession = SessionBrowser.Files(0)
 
             Else
 

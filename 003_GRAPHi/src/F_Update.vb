@@ -10,7 +10,7 @@ Public Class F_Update
 
         ' Without the Updates licence feature the latest version is not shown and the button stays
         ' disabled, whatever UpdateResult says.
-        If lic.LicFeature(tLicFeature.Updates) Then
+        If lic.LicFeature(tLicFeat.feat_FullUpdate) Then
             Label2.Text = Updater.NewVersion
             If Updater.UpdateResult = tUpdaterResult.UpdateFound Then
                 BtUpdate.Enabled = True

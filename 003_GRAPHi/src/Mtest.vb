@@ -338,7 +338,7 @@ Module Mtest
         szx = myGraphics.MeasureString("GAME OVER", SkBigFont).Width
         szy = myGraphics.MeasureString("GAME OVER", SkBigFont).Height
 
-        myGraphics.FillRectangle(New SolidBrush(MyForm.penAxis.Color), SkxMIN, SkyMIN + (SkyMAX - SkyMIN) / 2 - szy, SkxMAX - SkxMIN, 2 * szy)
+        myGraphics.FillRectangle(New SolidBrush(MyForm.penAxis.Color), SkxMIN, CInt(SkyMIN + (SkyMAX - SkyMIN) / 2 - szy), SkxMAX - SkxMIN, 2 * szy)
 
         If SkPts > MAIN.Config.Test Then
             myGraphics.DrawString("GAME OVER", SkBigFont, New SolidBrush(MyForm.colBG), SkxMIN + (SkxMAX - SkxMIN) / 2 - szx / 2, SkyMIN + (SkyMAX - SkyMIN) / 2 - szy / 2 - 10)
