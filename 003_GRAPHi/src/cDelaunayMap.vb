@@ -16,7 +16,8 @@ Public Class cDelaunayMap
     Private Seen As New HashSet(Of PointF)
     Private Tri As New List(Of cTri)
     Private xMin, xRange, yMin, yRange As Double
-    Private LastTri As Integer         'Triangle of the last Intpol hit, tried first
+    Private G As Integer               'Bucket grid of G x G cells over the scaled points
+    Private Cells() As List(Of cTri)   'Triangles whose bounding box touches each cell
 
     Public Sub New()
 
@@ -72,7 +73,21 @@ Public Class cDelaunayMap
         Next
 
         Tri.RemoveAll(Function(t) t.A >= n Or t.B >= n Or t.C >= n)
-        LastTri = 0
+
+        ' Bucket grid, so Intpol only tests the triangles near the point
+        G = CInt(Math.Sqrt(Tri.Count)) + 1
+        ReDim Cells(G * G - 1)
+        For i As Integer = 0 To G * G - 1
+            Cells(i) = New List(Of cTri)
+        Next
+        For Each t As cTri In Tri
+            Dim xs() As Double = {xP(t.A), xP(t.B), xP(t.C)}, ys() As Double = {yP(t.A), yP(t.B), yP(t.C)}
+            For i As Integer = Cell(xs.Min) To Cell(xs.Max)
+                For j As Integer = Cell(ys.Min) To Cell(ys.Max)
+                    Cells(i * G + j).Add(t)
+                Next
+            Next
+        Next
 
     End Sub
 
@@ -89,24 +104,25 @@ Public Class cDelaunayMap
         Return t
     End Function
 
+    Private Function Cell(ByVal c As Double) As Integer
+        Return Math.Max(0, Math.Min(G - 1, CInt(Math.Floor(c * G))))
+    End Function
+
     ''' <summary>
     ''' z at (x, y), linear (barycentric) inside the triangle that holds the point.
     ''' </summary>
     Public Function Intpol(ByVal x As Single, ByVal y As Single) As Single
         Dim u As Double = (x - xMin) / xRange
         Dim v As Double = (y - yMin) / yRange
-        Dim t As cTri
         Dim d, l1, l2, l3 As Double
         Const Eps As Double = 0.000000001
 
-        For k As Integer = -1 To Tri.Count - 1
-            t = Tri(If(k < 0, LastTri, k))
+        For Each t As cTri In Cells(Cell(u) * G + Cell(v))
             d = (yP(t.B) - yP(t.C)) * (xP(t.A) - xP(t.C)) + (xP(t.C) - xP(t.B)) * (yP(t.A) - yP(t.C))
             l1 = ((yP(t.B) - yP(t.C)) * (u - xP(t.C)) + (xP(t.C) - xP(t.B)) * (v - yP(t.C))) / d
             l2 = ((yP(t.C) - yP(t.A)) * (u - xP(t.C)) + (xP(t.A) - xP(t.C)) * (v - yP(t.C))) / d
             l3 = 1 - l1 - l2
             If l1 >= -Eps And l2 >= -Eps And l3 >= -Eps Then
-                If k >= 0 Then LastTri = k
                 Return CSng(l1 * zP(t.A) + l2 * zP(t.B) + l3 * zP(t.C))
             End If
         Next

@@ -6,7 +6,7 @@ Public Class CustomSourceTests
 
     ' Source A from a small CSV: column 1 = 1, 2, 3, 4; column 2 = 10, 20, (empty), 40.
     Private Sub LoadSourceA()
-        Dim Path As String = IO.Path.Combine(IO.Path.GetTempPath(), "GRAPHi_CustomSourceTests.csv")
+        Dim Path As String = IO.Path.GetTempFileName()
         File.WriteAllLines(Path, {"x,y", "1,10", "2,20", "3,", "4,40"})
         MAIN.Sepps(0) = ","
         Dim S As New cSourceFile(1, False)
@@ -18,6 +18,7 @@ Public Class CustomSourceTests
         S.ReadToEnd = True
         S.Col = 2
         Assert.True(S.Load(False))
+        File.Delete(Path)
         MAIN.Source(1) = S
     End Sub
 
@@ -32,7 +33,7 @@ Public Class CustomSourceTests
 
     <Fact>
     Public Sub FormulaIsEvaluatedPerRow()
-        Dim CA As cCustomArray = Calc("if([A001+0] > 1, [A002+0] * 2, [A001+0])")
+        Dim CA As cCustomArray = Calc("If([A001+0] > 1, [A002+0] * 2, [A001+0])")
         Assert.Equal(New Single?() {1, 40, Nothing, 80}, CA.Values.ToArray())
         Assert.True(CA.Loaded)
         Assert.False(CA.Changed)

@@ -1,0 +1,2 @@
+' Windows Forms under Mono does not take forms built on several threads at once.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>

@@ -1,0 +1,49 @@
+Imports System.Collections.ObjectModel
+Imports System.Reflection
+Imports Microsoft.VisualBasic.ApplicationServices
+Imports GRAPHi
+
+''' <summary>
+''' Starts GRAPHi in the test process the way My.Application does: Startup, then the main form.
+''' The licence check is taken as done (MAIN.LicChecked) before the first window loads.
+''' </summary>
+Public Module GRAPHiApp
+
+    Private MainWindow As F_Graph
+
+    Private ReadOnly Property MyApp As Object
+        Get
+            Return GetType(F_Graph).Assembly.GetType("GRAPHi.My.MyProject").GetProperty("Application", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        End Get
+    End Property
+
+    Private Function CallApp(ByVal Name As String, ByVal ParamArray Args() As Object) As Object
+        Return GetType(WindowsFormsApplicationBase).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MyApp, Args)
+    End Function
+
+    ''' <summary>
+    ''' The first window, started once for all tests.
+    ''' </summary>
+    Public Function Start() As F_Graph
+        If MainWindow Is Nothing Then
+            CallApp("OnStartup", New StartupEventArgs(New ReadOnlyCollection(Of String)(New String() {})))
+            MAIN.LicChecked = True
+            CallApp("OnCreateMainForm")
+            MainWindow = GetType(WindowsFormsApplicationBase).GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(MyApp)
+            MainWindow.Show()
+            Pump()
+        End If
+        Return MainWindow
+    End Function
+
+    ''' <summary>
+    ''' Lets queued window messages and events run.
+    ''' </summary>
+    Public Sub Pump()
+        For i = 1 To 20
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+    End Sub
+
+End Module
