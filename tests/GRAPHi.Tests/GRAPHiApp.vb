@@ -37,6 +37,34 @@ Public Module GRAPHiApp
     End Function
 
     ''' <summary>
+    ''' Runs Action on the first visible open form of type T (a modal dialog included) as soon as it
+    ''' shows, from a timer on the UI thread. Call it before the code that opens the dialog.
+    ''' </summary>
+    Public Sub OnDialog(Of T As Form)(ByVal Action As Action(Of T), Optional ByVal Where As Func(Of T, Boolean) = Nothing)
+        Dim Tm As New Timer With {.Interval = 50}
+        AddHandler Tm.Tick, Sub()
+                                Dim F As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso (Where Is Nothing OrElse Where(x)))
+                                If F IsNot Nothing Then
+                                    Tm.Stop()
+                                    Action(F)
+                                End If
+                            End Sub
+        Tm.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next message box with its default button; the returned list gets its text.
+    ''' </summary>
+    Public Function AnswerMessageBox() As List(Of String)
+        Dim Texts As New List(Of String)
+        OnDialog(Of Form)(Sub(F)
+                              Texts.Add(CStr(F.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)))
+                              F.Close()
+                          End Sub, Function(F) F.GetType.Name = "MessageBoxForm")
+        Return Texts
+    End Function
+
+    ''' <summary>
     ''' Lets queued window messages and events run.
     ''' </summary>
     Public Sub Pump()
