@@ -19,6 +19,7 @@ Public Class CustomSourceTests
         S.Col = 2
         Assert.True(S.Load(False))
         File.Delete(Path)
+        S.Init = True
         MAIN.Source(1) = S
     End Sub
 
@@ -42,6 +43,30 @@ Public Class CustomSourceTests
         CA.FunctionStr = "[A001+0]"
         Assert.True(CA.Changed)
         Assert.False(CA.Loaded)
+    End Sub
+
+    <Fact>
+    Public Sub FunctionAddedInTheDialogBecomesAFieldOfSourceF()
+        Dim F As F_Graph = GRAPHiApp.Start()
+        LoadSourceA()
+        MAIN.SrcUpdateAll(1, tSrcLoad.Loaded)
+        GRAPHiApp.OnDialog(Of F_CustomSrc)(Sub(D)
+                                                D.BtChAdd.PerformClick()
+                                                D.TbHead.Text = "Double"
+                                                D.TbFunctString.Text = "[A002+0]*2"
+                                                D.OK_Button.PerformClick()
+                                            End Sub)
+        F.SourceBox.SelectedIndex = 0
+        F.CMsrcEdit.PerformClick()
+        Dim Col As Integer = MAIN.CustomSrc.Arrays.Count
+        Assert.Equal("Double", MAIN.Source(0).GetHeader(Col))
+        Assert.Equal(New Single?() {20, 40, Nothing, 80}, MAIN.Source(0).GetCol(Col))
+        ' Reloading A recomputes the function.
+        File.WriteAllLines(MAIN.Source(1).Path, {"x,y", "1,1", "2,2", "3,3", "4,4"})
+        F.TsBtReload.PerformClick()
+        Assert.Equal(New Single?() {2, 4, 6, 8}, MAIN.Source(0).GetCol(Col))
+        MAIN.CustomSrc.Arrays.RemoveAt(Col - 1)
+        MAIN.Source(0).SetCustom()
     End Sub
 
     <Fact>
