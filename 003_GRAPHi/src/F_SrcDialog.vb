@@ -108,7 +108,8 @@ Public Class F_SrcDialog
 
 
     Private Sub F_SrcDialog_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing Then
+        ' Mono reports UserClosing also when a finished load closes the dialog with OK.
+        If e.CloseReason = CloseReason.UserClosing And DialogResult <> DialogResult.OK Then
             DialogResult = DialogResult.Cancel
             ' Ruined means the source was loaded when the dialog opened but no longer is.
             If PreLoaded And Not Source(SID).Loaded Then
@@ -812,8 +813,8 @@ ReadNext:
 
         irowmin = WSRange.FirstRowIndex
         icolmin = WSRange.FirstColumnIndex
-        irowmax = WSRange.LastRowIndex + irowmin
-        icolmax = WSRange.LastColumnIndex + icolmin
+        irowmax = WSRange.LastRowIndex
+        icolmax = WSRange.LastColumnIndex
 
         row = irowmin - 1
         ' Rows are scanned from the first used row up to sheet row 100.
