@@ -583,7 +583,16 @@ Partial Public Class F_Graph
     End Sub
 
     Private Sub LoadLastCh(ByVal ID As Short)
-
+        ' Applies the last channel's columns, style and axis side to this channel's own Y source
+        ' (only column numbers are kept) and switches it on.
+        Dim SID As Integer = MyGRAPH.Channels(ID).fYS.SID
+        If MyGRAPH.Channels(ID).AxisLeft <> LastChLeft Then ChAxisChange(ID)
+        MyGRAPH.Channels(ID).StyleLines = LastChStyleLines
+        MyGRAPH.Channels(ID).StylePts = LastChStylePts
+        MyGRAPH.Channels(ID).fXS.SetBySrc(SID, LastChXaxis)
+        MyGRAPH.Channels(ID).fColor.SetBySrc(SID, LastChZaxis)
+        ChAdd(ID)
+        ChButtons(ID).Text = MyGRAPH.Channels(ID).ButName
     End Sub
 
     Private Sub SaveLastCh(ByVal ID As Short)
@@ -618,12 +627,14 @@ Partial Public Class F_Graph
                 Exit Sub
             End If
         Else
-            If MyGRAPH.Channels(ID).Active Then ChRem(ID)
-            If bLastCh Then
-                ' Re-checking raises CheckedChanged again. With Ctrl still held, it takes the
-                ' LoadLastCh branch.
-                ChCheckBox(ID).Checked = True
-                Exit Sub
+            If MyGRAPH.Channels(ID).Active Then
+                ChRem(ID)
+                If bLastCh Then
+                    ' Re-checking raises CheckedChanged again. With Ctrl still held, it takes the
+                    ' LoadLastCh branch. A channel that failed to activate is not re-checked.
+                    ChCheckBox(ID).Checked = True
+                    Exit Sub
+                End If
             End If
         End If
 

@@ -305,8 +305,9 @@ Public Class cChannel
                 bColByVal = True
             End If
             Dim TempArZOrig() As Single? = Source(SID).GetCol(Zcol)
-            zValMIN = TempArZOrig(0)
-            zValMAX = TempArZOrig(0)
+            ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
+            zValMIN = TempArZOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            zValMAX = TempArZOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
             ArDim = UBound(TempArZOrig)
             ReDim ArColor(ArDim)
             Dim i As Integer
@@ -392,8 +393,9 @@ Public Class cChannel
             End If
 
             Dim TempArWidthOrig() As Single? = Source(SID).GetCol(Col)
-            Dim zMax As Single = TempArWidthOrig(0)
-            Dim zMin As Single = TempArWidthOrig(0)
+            ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
+            Dim zMax As Single = TempArWidthOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            Dim zMin As Single = TempArWidthOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
             ArDim = UBound(TempArWidthOrig)
             ReDim ArWidthNorm(ArDim)
             ReDim ArWidth(ArDim)
@@ -472,8 +474,9 @@ Public Class cChannel
 
             Dim YENDMAX As Single, YENDMIN As Single
 
-            YENDMIN = TempArXEnd(0)
-            YENDMAX = TempArXEnd(0)
+            ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
+            YENDMIN = TempArXEnd.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            YENDMAX = TempArXEnd.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
 
             ArDim = UBound(TempArXEnd)
             ReDim ArYend(ArDim)
@@ -519,8 +522,9 @@ Public Class cChannel
             Dim TempArYEND() As Single? = Source(XtoSID).GetCol(XtoCol)
             Dim XENDMIN, XENDMAX As Single
 
-            XENDMIN = TempArYEND(0)
-            XENDMAX = TempArYEND(0)
+            ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
+            XENDMIN = TempArYEND.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            XENDMAX = TempArYEND.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
 
             ArDim = UBound(TempArYEND)
             ReDim ArXend(ArDim)

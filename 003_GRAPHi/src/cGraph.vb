@@ -1449,6 +1449,9 @@ Public Class cGraph
 
     Public Sub EditAxis(ByVal Area As tArea)
 
+        ' Outside every area (GetArea gives tArea.None) there is no axis to edit.
+        If Area = tArea.None Then Exit Sub
+
         MyForm.FAxisOpt.AreaID = Area
 
         If MyForm.FAxisOpt.ShowDialog = DialogResult.OK Then DrawAll()

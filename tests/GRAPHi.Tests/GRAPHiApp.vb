@@ -11,6 +11,10 @@ Public Module GRAPHiApp
 
     Private MainWindow As F_Graph
 
+    ' What the first window showed right after the start, before any test changed it.
+    Public StartTitle As String
+    Public StartScreenShown As Boolean
+
     Private ReadOnly Property MyApp As Object
         Get
             Return GetType(F_Graph).Assembly.GetType("GRAPHi.My.MyProject").GetProperty("Application", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
@@ -32,6 +36,8 @@ Public Module GRAPHiApp
             MainWindow = GetType(WindowsFormsApplicationBase).GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(MyApp)
             MainWindow.Show()
             Pump()
+            StartTitle = MainWindow.Text
+            StartScreenShown = MainWindow.PictureBox2.Visible
         End If
         Return MainWindow
     End Function

@@ -10,10 +10,10 @@ Public Class StartTests
     Public Sub StartBehindLicence_ShowsStartScreen()
         Dim F As F_Graph = GRAPHiApp.Start()
         Assert.True(F.Visible)
-        Assert.Equal("GRAPHi 5.1.4", F.Text)
-        Assert.True(F.PictureBox2.Visible)
+        Assert.Equal("GRAPHi 5.1.4", GRAPHiApp.StartTitle)
+        Assert.True(GRAPHiApp.StartScreenShown)
         Assert.Same(F, MAIN.GFORMS(0))
-        Assert.Equal(" A | ", F.SourceBox.Items(1).ToString)
+        Assert.Equal(" f | Functions", F.SourceBox.Items(0).ToString)
     End Sub
 
     <Fact>
