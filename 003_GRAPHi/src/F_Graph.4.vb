@@ -194,8 +194,9 @@ Partial Public Class F_Graph
 
                 For Each arg In My.Application.CommandLineArgs
                     ' Arguments starting with - or / are treated as switches and are
-                    ' case-insensitive through UCase. Any other argument is a candidate file path.
-                    If Strings.Left(arg, 1) = "-" OrElse Strings.Left(arg, 1) = "/" Then
+                    ' case-insensitive through UCase. Any other argument is a candidate file path,
+                    ' and so is an existing file whose absolute path starts with /.
+                    If Strings.Left(arg, 1) = "-" OrElse (Strings.Left(arg, 1) = "/" AndAlso Not File.Exists(arg)) Then
                         Select Case UCase(arg)
                             Case "-LOAD"
                                 bLoad = True

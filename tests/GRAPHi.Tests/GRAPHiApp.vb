@@ -38,8 +38,22 @@ Public Module GRAPHiApp
             Pump()
             StartTitle = MainWindow.Text
             StartScreenShown = MainWindow.PictureBox2.Visible
+            Return MainWindow
         End If
-        Return MainWindow
+        ' Each later test gets a new window on an empty program: the open windows close, the
+        ' sources are removed and the function source is back to one new array.
+        For Each W As F_Graph In MAIN.GFORMS.Values.ToList()
+            W.Close()
+        Next
+        For i As Short = 1 To 26
+            MAIN.Source(i).Remove()
+        Next
+        MAIN.CustomSrc.Arrays.Clear()
+        MAIN.CustomSrc.Arrays.Add(New cCustomArray(MAIN.CustomSrc))
+        MAIN.Source(0).SetCustom()
+        MAIN.AddForm()
+        Pump()
+        Return MAIN.GFORMS.Values.Last()
     End Function
 
     ''' <summary>
@@ -48,11 +62,18 @@ Public Module GRAPHiApp
     ''' </summary>
     Public Sub OnDialog(Of T As Form)(ByVal Action As Action(Of T), Optional ByVal Where As Func(Of T, Boolean) = Nothing)
         Dim Tm As New Timer With {.Interval = 50}
+        Dim Ticks As Integer = 0
         AddHandler Tm.Tick, Sub()
                                 Dim F As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso (Where Is Nothing OrElse Where(x)))
+                                Ticks += 1
                                 If F IsNot Nothing Then
                                     Tm.Stop()
                                     Action(F)
+                                ElseIf Ticks = 200 Then
+                                    ' After 10 s the wait ends, and a dialog of that type still open
+                                    ' is closed, so a failing test cannot hang the run.
+                                    Tm.Stop()
+                                    Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal)?.Close()
                                 End If
                             End Sub
         Tm.Start()

@@ -12,7 +12,7 @@ Public Class StartTests
         Assert.True(F.Visible)
         Assert.Equal("GRAPHi 5.1.4", GRAPHiApp.StartTitle)
         Assert.True(GRAPHiApp.StartScreenShown)
-        Assert.Same(F, MAIN.GFORMS(0))
+        Assert.Contains(F, MAIN.GFORMS.Values)
         Assert.Equal(" f | Functions", F.SourceBox.Items(0).ToString)
     End Sub
 
