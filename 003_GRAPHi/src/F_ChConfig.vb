@@ -336,11 +336,10 @@ Public Class F_ChConfig
 
     End Sub
 
-    Private Sub RbColByVal_Click(sender As Object, e As System.EventArgs) Handles RbColByVal.Click
+    Private Sub RbColByVal_Click(sender As Object, e As System.EventArgs) Handles RbColByVal.MouseClick
 
-        ' A click raised with EventArgs.Empty, as PerformClick does, is ignored. Only a real click
-        ' opens the field picker.
-        If e Is EventArgs.Empty Then Exit Sub
+        ' Only a real click opens the field picker: MouseClick, because Mono raises the Click of a
+        ' mouse click with EventArgs.Empty, as PerformClick and focusing the button do.
 
         If MyChannel.ColByVal Then
             MAIN.Fieldpicker.PickedField.SID = MyChannel.fColor.SID

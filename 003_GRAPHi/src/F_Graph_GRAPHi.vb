@@ -284,6 +284,8 @@ Partial Public Class F_Graph
             ' depends only on having no active channels.
             If MyGRAPH.ActChs > 0 OrElse bSkReady Then
                 MainMenuOn = False
+                ' Mono does not lay out a hidden control, so the plot takes the start screen's size.
+                If PictureBox1.Size <> PictureBox2.Size Then PictureBox1.Bounds = PictureBox2.Bounds : MyGRAPH.ReSized()
                 PictureBox1.Visible = True
                 PictureBox2.Visible = False
             End If

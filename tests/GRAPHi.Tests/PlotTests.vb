@@ -165,7 +165,7 @@ Public Class PlotTests
                                               G.yRight.yScaleMIN(True) = 500
                                               D.ButFitY.PerformClick()
                                               Pick(4) ' colour by value on c
-                                              Raise(D.RbColByVal, "OnClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+                                              Raise(D.RbColByVal, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
                                               D.ChDelaunay.Checked = True
                                               G.zScaleMIN = 50
                                               D.ButFitZ.PerformClick()
@@ -398,7 +398,7 @@ Public Class PlotTests
         Plot(1, 1, 2)
         GRAPHiApp.OnDialog(Of F_ChConfig)(Sub(D)
                                               Pick(4)
-                                              Raise(D.RbColByVal, "OnClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+                                              Raise(D.RbColByVal, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
                                               D.Close()
                                           End Sub)
         Key(Keys.D1)
