@@ -592,7 +592,7 @@ Partial Public Class F_Graph
         ' The path is joined without a separator, so MyPath has to end with a backslash.
         If System.IO.File.Exists(MyPath & "Documentation\HTML Manual\mainwindow.html") Then
 
-            System.Diagnostics.Process.Start(MyPath & "Documentation\HTML Manual\mainwindow.html")
+            OpenWithShell(MyPath & "Documentation\HTML Manual\mainwindow.html")
 
         Else
 
@@ -607,7 +607,7 @@ Partial Public Class F_Graph
 
         If System.IO.File.Exists(MyPath & "Documentation\Ncalc functions.pdf") Then
 
-            System.Diagnostics.Process.Start(MyPath & "Documentation\Ncalc functions.pdf")
+            OpenWithShell(MyPath & "Documentation\Ncalc functions.pdf")
 
         Else
 

@@ -65,6 +65,6 @@ Public Class F_Update
     End Sub
 
     Private Sub LinkLabel1_LinkClicked(sender As System.Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles LinkLabel1.LinkClicked
-        Process.Start("http://www.research-group.example/")
+        OpenWithShell("http://www.research-group.example/")
     End Sub
 End Class

@@ -34,6 +34,18 @@ Public Module Tools
         Return SessionDir & SavedPath
     End Function
 
+    ''' <summary>
+    ''' Opens a document or web address with the desktop's opener. Mono's shell execute starts
+    ''' none, so there xdg-open is called by name, with the path's backslashes turned.
+    ''' </summary>
+    Public Sub OpenWithShell(ByVal Target As String)
+        If Type.GetType("Mono.Runtime") Is Nothing Then
+            Process.Start(Target)
+        Else
+            Process.Start("xdg-open", """" & Target.Replace("\", "/") & """")
+        End If
+    End Sub
+
 End Module
 
 ''' <summary>

@@ -245,6 +245,20 @@ Public Class SessionTests
         Assert.Contains("  Autosave every five minutes", Seen)
         Assert.Equal("N/A (Network-Update is disabled)", Latest)
         Assert.Equal("GRAPHi 5.1.4", Title)
+        ' Help opens the shipped manual and functions PDF with the desktop's opener (stand-in).
+        Dim Log As String = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("GRAPHI_STUB_LOG", Log)
+        Environment.SetEnvironmentVariable("PATH", Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/bin")) & ":" & Environment.GetEnvironmentVariable("PATH"))
+        F.UserManualToolStripMenuItem.PerformClick()
+        F.FunctionSourceHelpToolStripMenuItem.PerformClick()
+        For i = 1 To 50
+            If File.ReadAllLines(Log).Length = 2 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Dim Opened() As String = File.ReadAllLines(Log).OrderBy(Function(x) x).ToArray()
+        Assert.EndsWith("/Documentation/HTML Manual/mainwindow.html", Opened(0))
+        Assert.EndsWith("/Documentation/Ncalc functions.pdf", Opened(1))
+        Assert.True(File.Exists(Opened(0).Substring("xdg-open: ".Length)))
     End Sub
 
     <Fact>
