@@ -191,8 +191,18 @@ Public Class SessionTests
             F2.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F2, {New KeyEventArgs(Keys.Control Or Keys.W)})
             GRAPHiApp.Pump()
             Assert.Single(MAIN.GFORMS)
+
+            ' Ctrl+Q autosaves both windows first, then closes every window.
+            NewWindow(F)
+            File.Delete(MAIN.AutoSavePath)
+            F.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {New KeyEventArgs(Keys.Control Or Keys.Q)})
+            GRAPHiApp.Pump()
+            Assert.Empty(MAIN.GFORMS)
+            Assert.Equal(2, File.ReadAllLines(MAIN.AutoSavePath).Count(Function(L) L = "! Next Window"))
         Finally
-            Reset(F)
+            MAIN.AutoSaveCloseLock = False
+            MAIN.TimerAutoSave.Start()
+            If MAIN.GFORMS.Count > 0 Then Reset(F)
         End Try
     End Sub
 
