@@ -53,7 +53,7 @@ Public Module GRAPHiApp
         MAIN.Source(0).SetCustom()
         MAIN.AddForm()
         Pump()
-        Return MAIN.GFORMS.Values.Last()
+        Return MAIN.GFORMS(MAIN.FormID)
     End Function
 
     ''' <summary>

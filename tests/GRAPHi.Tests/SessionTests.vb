@@ -37,7 +37,7 @@ Public Class SessionTests
     Private Shared Function NewWindow(ByVal F As F_Graph) As F_Graph
         F.ToolStripButton5.PerformClick()
         GRAPHiApp.Pump()
-        Return MAIN.GFORMS.Values.Last()
+        Return MAIN.GFORMS(MAIN.FormID)
     End Function
 
     ' Closes every window but the first, and clears sources and channels.

@@ -166,7 +166,7 @@ Public Class SourceTests
         MAIN.CmLnArDone = False
         ' A new window runs the command line once, as the first window does at start.
         F.ToolStripButton5.PerformClick()
-        Dim F2 As F_Graph = MAIN.GFORMS.Values.Last()
+        Dim F2 As F_Graph = MAIN.GFORMS(MAIN.FormID)
         Assert.Equal(" A | cl.csv", F.SourceBox.Items(1).ToString)
         Assert.Equal(" B | ", F.SourceBox.Items(2).ToString)
         Assert.Equal(New Single?() {7, 8}, MAIN.Source(1).GetCol(2))
@@ -185,7 +185,7 @@ Public Class SourceTests
         Assert.Equal(New Single?() {10, 20, 30}, MAIN.Source(1).GetCol(2))
         ' Rename relabels every window.
         F.ToolStripButton5.PerformClick()
-        Dim F2 As F_Graph = MAIN.GFORMS.Values.Last()
+        Dim F2 As F_Graph = MAIN.GFORMS(MAIN.FormID)
         GRAPHiApp.OnDialog(Of Form)(Sub(D)
                                         D.Controls.OfType(Of TextBox).First().Text = "Run 1"
                                         D.DialogResult = DialogResult.OK
