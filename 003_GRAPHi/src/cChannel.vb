@@ -307,7 +307,7 @@ Public Class cChannel
             Dim TempArZOrig() As Single? = Source(SID).GetCol(Zcol)
             ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
             zValMIN = TempArZOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
-            zValMAX = TempArZOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            zValMAX = zValMIN
             ArDim = UBound(TempArZOrig)
             ReDim ArColor(ArDim)
             Dim i As Integer
@@ -395,7 +395,7 @@ Public Class cChannel
             Dim TempArWidthOrig() As Single? = Source(SID).GetCol(Col)
             ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
             Dim zMax As Single = TempArWidthOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
-            Dim zMin As Single = TempArWidthOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            Dim zMin As Single = zMax
             ArDim = UBound(TempArWidthOrig)
             ReDim ArWidthNorm(ArDim)
             ReDim ArWidth(ArDim)
@@ -476,7 +476,7 @@ Public Class cChannel
 
             ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
             YENDMIN = TempArXEnd.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
-            YENDMAX = TempArXEnd.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            YENDMAX = YENDMIN
 
             ArDim = UBound(TempArXEnd)
             ReDim ArYend(ArDim)
@@ -524,7 +524,7 @@ Public Class cChannel
 
             ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
             XENDMIN = TempArYEND.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
-            XENDMAX = TempArYEND.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            XENDMAX = XENDMIN
 
             ArDim = UBound(TempArYEND)
             ReDim ArXend(ArDim)

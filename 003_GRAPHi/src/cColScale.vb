@@ -11,10 +11,6 @@ Public Class cColScale
     Private Pos As New List(Of Single)
     Private Col As New List(Of Color)
 
-    Public Sub New()
-
-    End Sub
-
     ''' <summary>
     ''' False if the file cannot be read or holds no stop.
     ''' </summary>

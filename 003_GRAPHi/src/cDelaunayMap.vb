@@ -19,10 +19,6 @@ Public Class cDelaunayMap
     Private G As Integer               'Bucket grid of G x G cells over the scaled points
     Private Cells() As List(Of cTri)   'Triangles whose bounding box touches each cell
 
-    Public Sub New()
-
-    End Sub
-
     ''' <summary>
     ''' Rows with an empty value are skipped, and so are repeated (x, y) points: the first z stays.
     ''' </summary>
