@@ -647,7 +647,7 @@ Partial Public Class F_Graph
     Private Sub OpenWithExcelToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenWithExcelToolStripMenuItem.Click
         Dim PSInfo As New ProcessStartInfo
         Dim CurSRC As Integer = SourceBox.SelectedIndex
-        PSInfo.FileName = """excel"""
+        PSInfo.FileName = "excel"
         PSInfo.Arguments = """" & Source(CurSRC).Path & """"
         ' If Excel cannot be started, nothing happens.
         Try

@@ -1020,7 +1020,7 @@ ErrorExit:
         End If
 
         xShSelIndChLock = False
-        OldSheet = CbSheets.SelectedItem.ToString
+        OldSheet = If(CbSheets.SelectedItem Is Nothing, "", CbSheets.SelectedItem.ToString)
 
         If ExcelSuccess Then
             SetName()

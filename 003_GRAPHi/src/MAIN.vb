@@ -54,8 +54,10 @@ Public Module MAIN
     Public FieldpickerDual As New F_FieldPickerDual
 
     '------- Last channel -------'
-    Public LastChFieldID, LastChXaxis, LastChZaxis As Integer
-    Public LastChStyleLines, LastChStylePts, LastChLeft As Boolean
+    ' Until a channel is switched on, these are a new channel's values (colour off, lines, left axis).
+    Public LastChFieldID, LastChXaxis As Integer
+    Public LastChZaxis As Integer = -1
+    Public LastChStyleLines As Boolean = True, LastChStylePts As Boolean = False, LastChLeft As Boolean = True
 
     '------- Sessions -------'
     Public LastSession As String = ""
@@ -160,7 +162,9 @@ Public Module MAIN
     ''' </summary>
     Public Sub RestoreLastSession(ByRef Caller As F_Graph)
         Dim Sess As New cSession
-        Sess.LoadFromFile(Caller, MyPath & "config\LastSession" & Config.LastSessID & ".GRAPHi", True)
+        If Not Sess.LoadFromFile(Caller, MyPath & "config\LastSession" & Config.LastSessID & ".GRAPHi", True) Then
+            MsgBox("Failed to load session!", MsgBoxStyle.Critical)
+        End If
     End Sub
 
     Public Sub LoadPreConf()

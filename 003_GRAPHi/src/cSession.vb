@@ -633,8 +633,6 @@ Public Class cSession
         Dim CurrentCultDEF As Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
-        If Not AutoSaveSess Then MAIN.LastSession = Path
-
         Dim strTemp() As String
         Init()
 
@@ -883,7 +881,8 @@ Public Class cSession
             End If
         Next
         ' The running session is replaced only after every source path has been resolved or
-        ' accepted.
+        ' accepted. LastSession is set first: the window title is taken from it inside SetSession.
+        If Not AutoSaveSess Then MAIN.LastSession = Path
         SetSession(Caller)
 
         ' Only loads the user asked for are added to the session history.

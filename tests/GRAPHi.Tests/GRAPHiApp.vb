@@ -14,6 +14,7 @@ Public Module GRAPHiApp
     ' What the first window showed right after the start, before any test changed it.
     Public StartTitle As String
     Public StartScreenShown As Boolean
+    Public StartLastCh As Object()
 
     Private ReadOnly Property MyApp As Object
         Get
@@ -38,6 +39,7 @@ Public Module GRAPHiApp
             Pump()
             StartTitle = MainWindow.Text
             StartScreenShown = MainWindow.PictureBox2.Visible
+            StartLastCh = {MAIN.LastChXaxis, MAIN.LastChZaxis, MAIN.LastChStyleLines, MAIN.LastChStylePts, MAIN.LastChLeft}
             Return MainWindow
         End If
         ' Each later test gets a new window on an empty program: the open windows close, the

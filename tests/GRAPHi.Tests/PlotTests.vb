@@ -133,6 +133,18 @@ Public Class PlotTests
 
     <Fact>
     Public Sub CtrlTick_AppliesLastChannelAndStopsWhenItCannot()
+        ' With the last channel a start leaves (none switched on yet), Ctrl+tick draws like a plain tick.
+        MAIN.LastChXaxis = GRAPHiApp.StartLastCh(0) : MAIN.LastChZaxis = GRAPHiApp.StartLastCh(1)
+        MAIN.LastChStyleLines = GRAPHiApp.StartLastCh(2) : MAIN.LastChStylePts = GRAPHiApp.StartLastCh(3) : MAIN.LastChLeft = GRAPHiApp.StartLastCh(4)
+        Hold(Keys.Control)
+        Try
+            F.ChCheckBox(2).Checked = True
+        Finally
+            Hold(Keys.None)
+        End Try
+        Assert.Equal({True, True, False, False}, {G.Channels(2).Active, G.Channels(2).StyleLines, G.Channels(2).StylePts, G.Channels(2).ColByVal})
+        Assert.True(G.Channels(2).AxisLeft)
+        F.ChCheckBox(2).Checked = False
         Plot(1, 1, 3)
         GRAPHiApp.OnDialog(Of F_ChConfig)(Sub(D)
                                               D.ChPoints.Checked = True

@@ -132,6 +132,21 @@ Public Class SessionTests
             Assert.StartsWith("File not found: gone.csv", Texts.Single())
             Assert.Equal("Failed to load session!", Failed.Single())
             Assert.False(MAIN.Source(1).Loaded)
+
+            ' A data file opened as a session fails and does not become the file Ctrl+S writes to.
+            Dim Csv As String = Path.Combine(Dir, "data.csv")
+            File.WriteAllLines(Csv, {"t;u", "1;2"})
+            MAIN.LastSession = ""
+            Failed = GRAPHiApp.AnswerMessageBox()
+            AnswerFileDialog(Csv)
+            F.ToolStripButton2.PerformClick()
+            Assert.Equal("Failed to load session!", Failed.Single())
+            Dim Named As String = Path.Combine(Dir, "named.GRAPHi")
+            File.Delete(Named)
+            AnswerFileDialog(Named)
+            F.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {New KeyEventArgs(Keys.Control Or Keys.S)})
+            Assert.Equal({"t;u", "1;2"}, File.ReadAllLines(Csv))
+            Assert.Equal(Named, MAIN.LastSession)
         Finally
             Reset(F)
         End Try
@@ -141,7 +156,17 @@ Public Class SessionTests
     Public Sub AutosaveTimer_ThenRestoreLastSessionOnStartScreen()
         Dim F As F_Graph = GRAPHiApp.Start()
         Dim Prev As String = MAIN.MyPath & "config\LastSession" & MAIN.Config.LastSessID & ".GRAPHi"
+        ' "** Restore Last Session **" is the first row of the start screen.
+        Dim Restore = Sub()
+                          GetType(Control).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.PictureBox2, {New MouseEventArgs(MouseButtons.Left, 1, 50, 85, 0)})
+                          GRAPHiApp.Pump()
+                      End Sub
         Try
+            ' Without a previous run's autosave, Restore says that it failed.
+            File.Delete(Prev)
+            Dim Failed = GRAPHiApp.AnswerMessageBox()
+            Restore()
+            Assert.Equal("Failed to load session!", Failed.Single())
             Assert.NotEqual(Path.GetFullPath(MAIN.AutoSavePath.Replace("\", "/")), Path.GetFullPath(Prev.Replace("\", "/")))
             SetSource(3, "auto", 2)
             Attach(F)
@@ -152,9 +177,7 @@ Public Class SessionTests
             Reset(F)
             Assert.True(F.PictureBox2.Visible)
 
-            ' "** Restore Last Session **" is the first row of the start screen.
-            GetType(Control).GetMethod("OnMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.PictureBox2, {New MouseEventArgs(MouseButtons.Left, 1, 50, 85, 0)})
-            GRAPHiApp.Pump()
+            Restore()
             Assert.Equal("auto", MAIN.Source(3).ShortName)
             Assert.True(MAIN.Source(3).Loaded)
             Assert.True(F.ChCheckBox(1).Checked)

@@ -121,6 +121,16 @@ Public Class SourceTests
             Assert.Equal(New Single?() {10.5, 20, 0, 40.25}, MAIN.Source(1).GetCol(4))
             MAIN.Source(1).Remove()
         Next
+        ' A text file named .xlsx is no workbook: the dialog stays open and says that it failed.
+        Dim Stat As String = ""
+        GRAPHiApp.OnDialog(Of F_SrcDialog)(Sub(D)
+                                               Stat = D.StatusLabel.Text
+                                               D.Cancel_Button.PerformClick()
+                                           End Sub, Function(D) D.OK_Button.Text = "Load" AndAlso D.StatusLabel.Text.EndsWith("failed!"))
+        PickFiles(MakeFile("fake.xlsx", "x,y", "1,2"))
+        F.TsButAddFile.PerformClick()
+        Assert.Equal("Auto Config failed!", Stat)
+        Assert.False(MAIN.Source(1).Init)
     End Sub
 
     <Fact>
@@ -196,7 +206,7 @@ Public Class SourceTests
         Assert.Equal(" A | Run 1", F2.SourceBox.Items(1).ToString)
         F2.Close()
         F.SourceBox.SelectedIndex = 1
-        ' Show in Folder starts the explorer stand-in; Open with Excel fails quietly.
+        ' Show in Folder and Open with Excel start the explorer and excel stand-ins.
         Dim Log As String = Path.Combine(Dir, "stub.log")
         File.Delete(Log)
         Environment.SetEnvironmentVariable("GRAPHI_STUB_LOG", Log)
@@ -207,7 +217,13 @@ Public Class SourceTests
             Threading.Thread.Sleep(100)
         Next
         Assert.Equal("explorer: /select," & P, File.ReadAllText(Log).Trim())
+        File.Delete(Log)
         F.OpenWithExcelToolStripMenuItem.PerformClick()
+        For i = 1 To 50
+            If File.Exists(Log) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal("excel: """ & P & """", File.ReadAllText(Log).Trim())
         ' A file gone since loading shows as failed after Reload All Files.
         File.Delete(P)
         F.TsBtReload.PerformClick()
