@@ -57,7 +57,8 @@ Public Module MAIN
     ' Until a channel is switched on, these are a new channel's values (colour off, lines, left axis).
     Public LastChFieldID, LastChXaxis As Integer
     Public LastChZaxis As Integer = -1
-    Public LastChStyleLines As Boolean = True, LastChStylePts As Boolean = False, LastChLeft As Boolean = True
+    Public LastChStylePts As Boolean
+    Public LastChStyleLines As Boolean = True, LastChLeft As Boolean = True
 
     '------- Sessions -------'
     Public LastSession As String = ""

@@ -94,6 +94,27 @@ Public Module GRAPHiApp
     End Function
 
     ''' <summary>
+    ''' Puts the stand-ins of stubs/bin first on the PATH, writing to a new empty log; returns its path.
+    ''' </summary>
+    Public Function UseStubs() As String
+        Dim Log As String = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("GRAPHI_STUB_LOG", Log)
+        Environment.SetEnvironmentVariable("PATH", Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/bin")) & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return Log
+    End Function
+
+    ''' <summary>
+    ''' The lines the stand-ins wrote to Log, once there are Count of them (or after 5 s).
+    ''' </summary>
+    Public Function StubLines(ByVal Log As String, ByVal Count As Integer) As String()
+        For i = 1 To 50
+            If File.ReadAllLines(Log).Length >= Count Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return File.ReadAllLines(Log)
+    End Function
+
+    ''' <summary>
     ''' Lets queued window messages and events run.
     ''' </summary>
     Public Sub Pump()

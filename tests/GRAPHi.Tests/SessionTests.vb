@@ -57,6 +57,11 @@ Public Class SessionTests
         GRAPHiApp.Pump()
     End Sub
 
+    ' A key pressed on a window or control, as its KeyDown handling sees it.
+    Private Shared Sub Key(ByVal C As Control, ByVal K As Keys)
+        C.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(C, {New KeyEventArgs(K)})
+    End Sub
+
     Private Shared Function AllControls(ByVal C As Control) As IEnumerable(Of Control)
         Return C.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
@@ -120,7 +125,7 @@ Public Class SessionTests
             SetSource(1, "gone", 2)
             Attach(F)
             MAIN.LastSession = Sess
-            F.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {New KeyEventArgs(Keys.Control Or Keys.S)})
+            Key(F, Keys.Control Or Keys.S)
             Assert.True(File.Exists(Sess))
             File.Delete(Path.Combine(Dir, "gone.csv"))
             Reset(F)
@@ -144,7 +149,7 @@ Public Class SessionTests
             Dim Named As String = Path.Combine(Dir, "named.GRAPHi")
             File.Delete(Named)
             AnswerFileDialog(Named)
-            F.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {New KeyEventArgs(Keys.Control Or Keys.S)})
+            Key(F, Keys.Control Or Keys.S)
             Assert.Equal({"t;u", "1;2"}, File.ReadAllLines(Csv))
             Assert.Equal(Named, MAIN.LastSession)
         Finally
@@ -211,14 +216,14 @@ Public Class SessionTests
             F2.ToolStripBtYL.PerformClick()
             Assert.False(F.SyncYLChecked)
 
-            F2.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F2, {New KeyEventArgs(Keys.Control Or Keys.W)})
+            Key(F2, Keys.Control Or Keys.W)
             GRAPHiApp.Pump()
             Assert.Single(MAIN.GFORMS)
 
             ' Ctrl+Q autosaves both windows first, then closes every window.
             NewWindow(F)
             File.Delete(MAIN.AutoSavePath)
-            F.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {New KeyEventArgs(Keys.Control Or Keys.Q)})
+            Key(F, Keys.Control Or Keys.Q)
             GRAPHiApp.Pump()
             Assert.Empty(MAIN.GFORMS)
             Assert.Equal(2, File.ReadAllLines(MAIN.AutoSavePath).Count(Function(L) L = "! Next Window"))
@@ -247,7 +252,7 @@ Public Class SessionTests
             Assert.Equal(11.0!, F2.MyGRAPH.drawFont.Size) ' the font goes to every window
 
             Dim Shown As Boolean = F.PnMenuVisible
-            F.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {New KeyEventArgs(Keys.Space)})
+            Key(F, Keys.Space)
             Assert.NotEqual(Shown, F.PnMenuVisible)
             F.ToolStripButton1.PerformClick()
             Assert.Equal(Shown, F.PnMenuVisible)
@@ -279,16 +284,10 @@ Public Class SessionTests
         Assert.Equal("N/A (Network-Update is disabled)", Latest)
         Assert.Equal("GRAPHi 5.1.4", Title)
         ' Help opens the shipped manual and functions PDF with the desktop's opener (stand-in).
-        Dim Log As String = Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("GRAPHI_STUB_LOG", Log)
-        Environment.SetEnvironmentVariable("PATH", Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/bin")) & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Dim Log As String = GRAPHiApp.UseStubs()
         F.UserManualToolStripMenuItem.PerformClick()
         F.FunctionSourceHelpToolStripMenuItem.PerformClick()
-        For i = 1 To 50
-            If File.ReadAllLines(Log).Length = 2 Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Dim Opened() As String = File.ReadAllLines(Log).OrderBy(Function(x) x).ToArray()
+        Dim Opened() As String = GRAPHiApp.StubLines(Log, 2).OrderBy(Function(x) x).ToArray()
         Assert.EndsWith("/Documentation/HTML Manual/mainwindow.html", Opened(0))
         Assert.EndsWith("/Documentation/Ncalc functions.pdf", Opened(1))
         Assert.True(File.Exists(Opened(0).Substring("xdg-open: ".Length)))
@@ -305,9 +304,9 @@ Public Class SessionTests
                                                                                D.OK_Button.PerformClick()
                                                                            End Sub)
                                     End Sub, Function(B) B.GetType().Name = "DialogForm")
-        F.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {New KeyEventArgs(Keys.Shift Or Keys.F1)}) ' source dialog for A
+        Key(F, Keys.Shift Or Keys.F1) ' source dialog for A
         Assert.True(Mtest.bSkRunning)
-        F.SourceBox.GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.SourceBox, {New KeyEventArgs(Keys.Escape)})
+        Key(F.SourceBox, Keys.Escape)
         Assert.False(Mtest.bSkRunning)
         Assert.False(MAIN.Source(1).Loaded)
     End Sub

@@ -207,23 +207,11 @@ Public Class SourceTests
         F2.Close()
         F.SourceBox.SelectedIndex = 1
         ' Show in Folder and Open with Excel start the explorer and excel stand-ins.
-        Dim Log As String = Path.Combine(Dir, "stub.log")
-        File.Delete(Log)
-        Environment.SetEnvironmentVariable("GRAPHI_STUB_LOG", Log)
-        Environment.SetEnvironmentVariable("PATH", Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/bin")) & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Dim Log As String = GRAPHiApp.UseStubs()
         F.ShowInFolderToolStripMenuItem.PerformClick()
-        For i = 1 To 50
-            If File.Exists(Log) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.Equal("explorer: /select," & P, File.ReadAllText(Log).Trim())
-        File.Delete(Log)
+        Assert.Equal("explorer: /select," & P, GRAPHiApp.StubLines(Log, 1).Single())
         F.OpenWithExcelToolStripMenuItem.PerformClick()
-        For i = 1 To 50
-            If File.Exists(Log) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.Equal("excel: """ & P & """", File.ReadAllText(Log).Trim())
+        Assert.Equal("excel: """ & P & """", GRAPHiApp.StubLines(Log, 2).Last())
         ' A file gone since loading shows as failed after Reload All Files.
         File.Delete(P)
         F.TsBtReload.PerformClick()
