@@ -14,6 +14,11 @@ Public Class F_AxisOpt
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        ' A value that is not a number keeps the dialog open and the graph unchanged; the colour
+        ' scale has no interval to read.
+        If Not IsNumeric(TBmin.Text) Or Not IsNumeric(TBmax.Text) Then Exit Sub
+        If MyAreaID <> tArea.zLeg And Not IsNumeric(TBint.Text) Then Exit Sub
+
         ' DialogResult is set before the values are read, so the caller sees OK even though the
         ' graph is changed in place below.
         Me.DialogResult = Windows.Forms.DialogResult.OK

@@ -418,13 +418,17 @@ Partial Public Class F_Graph
                 minTo = New Point(iPosX + iDX, iPosY + iDY)
                 MyBrush = New Drawing2D.LinearGradientBrush(minFrom, minTo, Color.OrangeRed, Color.LightGreen)
                 MyImage.FillRectangle(MyBrush, iPosX, iPosY, iDX, iDY)
+                MyBrush.Dispose()
             Else
                 SomeBrush = New SolidBrush(MyGRAPH.Channels(i).Color)
                 MyImage.FillRectangle(SomeBrush, iPosX, iPosY, iDX, iDY)
+                SomeBrush.Dispose()
             End If
             iPosY += iDY + 2
         Next
 
+        MyImage.Dispose()
+        If PicBoxChCol.BackgroundImage IsNot Nothing Then PicBoxChCol.BackgroundImage.Dispose()
         PicBoxChCol.BackgroundImage = Mypic
 
     End Sub

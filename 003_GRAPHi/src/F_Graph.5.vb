@@ -241,6 +241,7 @@ Partial Public Class F_Graph
             MainMenuCheck()
             SkInit(Me)
         End If
+        SrcDlog.Dispose()
         ' The return value follows the dialog's OK result, not the load result.
         Return SrcDlog.DialogResult = Windows.Forms.DialogResult.OK
     End Function
@@ -268,12 +269,15 @@ Partial Public Class F_Graph
             SrcDlog.StartPosition = FormStartPosition.CenterParent
             SrcDlog.ShowDialog()
             Result = SrcDlog.Result
+            SrcDlog.Dispose()
             ' The first cancelled or failed file stops the batch. Later files are not loaded, and
             ' pre-configuration and the full redraw are skipped.
             If Result <> tSrcLoad.Loaded Then
                 LoadState = False
                 Exit For
             Else
+                ' As in LoadSrc, the slot the dialog loaded into replaces the requested one.
+                SrcId = SrcDlog.SID
                 SrcUpdateAll(SrcId, tSrcLoad.Loaded)
                 SrcId += CShort(1)
                 If SrcId > 26 Then SrcId = 1

@@ -187,9 +187,11 @@ Partial Public Class F_Graph
                     For Each KVP As KeyValuePair(Of Integer, F_Graph) In GFORMS
                         If KVP.Key <> MyID Then
 
-                            KVP.Value.SyncXChecked = bSyncXChecked
-
+                            ' The lock is handed on first, because the partner's setter copies
+                            ' its own lock back onto this graph.
                             KVP.Value.MyGRAPH.xLocked = MyGRAPH.xLocked
+
+                            KVP.Value.SyncXChecked = bSyncXChecked
 
                             Exit For
                         End If

@@ -156,8 +156,6 @@ Partial Public Class F_Graph
         B = PictureBox2.Height - lMenu
         j = e.X : k = e.Y
         FileName = ""
-        brushL = New Font("Courier New", 10)
-        brushS = New Font("Courier New", 8)
 
         ' Redraws the clean snapshot from MainMenuStore over the working bitmap, erasing the
         ' previous hover frame before a new one is drawn.
@@ -172,6 +170,8 @@ Partial Public Class F_Graph
             MainMenuUpdate()
             Exit Sub
         End If
+        brushL = New Font("Courier New", 10)
+        brushS = New Font("Courier New", 8)
         If j < W / 2 Then
             For i = 0 To 10
                 If k < (70 + (i + 1) * 30) Then        'LEFT SIDE    RESTORE SESSION
@@ -211,6 +211,8 @@ Partial Public Class F_Graph
             End While
             myGraphicsMenu.DrawString(FileName, brushS, brushPV, lMenu + 5, B - 20)
         End If
+        brushL.Dispose()
+        brushS.Dispose()
         PictureBox2.BackgroundImage = BitMapMenu
         PictureBox2.Refresh()
     End Sub
@@ -276,6 +278,8 @@ Partial Public Class F_Graph
         MainMenuUpdate()
         ' Must come last so the snapshot used to clear hover frames holds the finished menu.
         MainMenuStore()
+        fontL.Dispose() : fontL2.Dispose() : fontS.Dispose() : fontS2.Dispose() : fontR.Dispose()
+        path.Dispose()
     End Sub
 
     Public Sub MainMenuCheck()
@@ -303,9 +307,12 @@ Partial Public Class F_Graph
 
     ''' <summary>
     ''' Both bitmaps are sized to the control, and the menu graphics draws into BitMapMenu. This
-    ''' must run before any menu drawing after a resize.
+    ''' must run before any menu drawing after a resize. The old ones are released first.
     ''' </summary>
     Public Sub MainMenuResize()
+        If myGraphicsMenu IsNot Nothing Then myGraphicsMenu.Dispose()
+        If BitMapMenu IsNot Nothing Then BitMapMenu.Dispose()
+        If BitMapMenu2 IsNot Nothing Then BitMapMenu2.Dispose()
         BitMapMenu = New Bitmap(PictureBox2.Size.Width, PictureBox2.Size.Height)
         BitMapMenu2 = New Bitmap(PictureBox2.Size.Width, PictureBox2.Size.Height)
         myGraphicsMenu = System.Drawing.Graphics.FromImage(BitMapMenu)
@@ -313,6 +320,7 @@ Partial Public Class F_Graph
     End Sub
 
     Private Sub MainMenuStore()
+        If BitMapMenu2 IsNot Nothing Then BitMapMenu2.Dispose()
         BitMapMenu2 = CType(BitMapMenu.Clone, Bitmap)
     End Sub
 

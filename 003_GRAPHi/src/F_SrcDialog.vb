@@ -634,6 +634,7 @@ ErrorExit:
                 If ikcnt = 50000 Then ' show status every 50000 lines
                     ikcnt = 0
                     If BackgroundWorker1.CancellationPending Then
+                        TFP.Close()
                         GoTo CancelThis
                     End If
                 End If
@@ -951,7 +952,7 @@ ErrorExit:
             ikcnt += 1
             If ikcnt = 50000 Then ' show status every 50000 lines
                 ikcnt = 0
-                If BackgroundWorker1.CancellationPending Then Return -2
+                If BackgroundWorker1.CancellationPending Then SR.Close() : Return -2
             End If
         Loop
 

@@ -49,7 +49,7 @@ Public Class F_Update
         'now update
         Try
             UpUp.FileName = MyPath & "config\g-up2.exe"
-            UpUp.Arguments = AppPath & " " & App.ToString & " " & Updater.NewUpdateVersion.ToString
+            UpUp.Arguments = """" & AppPath & """ " & App.ToString & " " & Updater.NewUpdateVersion.ToString
             Process.Start(UpUp)
         Catch ex As Exception
             MsgBox("Failed to start update application", MsgBoxStyle.Critical)

@@ -45,6 +45,8 @@ Module Mtest
     Public Sub SkInit(Optional ByRef GF As F_Graph = Nothing)
 
         If GF IsNot Nothing Then MyForm = GF
+        ' A restart with ENTER releases what the previous game drew with; SkExit does so on exit.
+        If GF Is Nothing Then myGraphics.Dispose() : myBitmap.Dispose() : SkBitmap.Dispose() : SkDrFont.Dispose() : SkBigFont.Dispose() : SkPen.Dispose() : SkBr.Dispose()
 
         ' Indices 0 to 500; the ring walks wrap to SkDim, so this bound must match it.
         ReDim SkX(500)
@@ -245,6 +247,8 @@ Module Mtest
         myGraphics.DrawString("[ESC]   Exit", SkDrFont, MyForm.brushAx, SkxMIN, SkyMAX + 35)
 
         SkBitmap = myBitmap.Clone()
+        myBrush.Dispose()
+        mypen.Dispose()
     End Sub
 
     Private Sub SkDraw()
@@ -286,9 +290,6 @@ Module Mtest
         Dim newX As Integer = SkX(SkHead)
         Dim newY As Integer = SkY(SkHead)
 
-        SkHead += 1
-        If SkHead > SkDim Then SkHead = 0
-
         Select Case SkDir
             Case 1
                 newY -= 10
@@ -300,11 +301,14 @@ Module Mtest
                 newX -= 10
         End Select
 
-        ' Tested before storing; storing first would match the head itself at distance 0 and
-        ' always crash.
+        ' Tested against the body before the head moves on; storing first would match the head
+        ' itself at distance 0 and always crash.
         If SkIsThere(newX, newY) Then
             SkCrash = True
         End If
+
+        SkHead += 1
+        If SkHead > SkDim Then SkHead = 0
 
         SkX(SkHead) = newX
         SkY(SkHead) = newY
@@ -320,8 +324,9 @@ Module Mtest
 
         ElseIf SkFon Then
             If SkIsThere(SkFx, SkFy) Then
-                ' Target length grows by 12 only while below SkDim.
-                If SkLnew < SkDim Then SkLnew += 12
+                ' Target length grows by 12 only while below SkDim, and never past it, so the body
+                ' fits the ring.
+                If SkLnew < SkDim Then SkLnew = Math.Min(SkLnew + 12, SkDim)
                 SkPts += 1000
                 SkFon = False
             End If
@@ -338,17 +343,20 @@ Module Mtest
         szx = myGraphics.MeasureString("GAME OVER", SkBigFont).Width
         szy = myGraphics.MeasureString("GAME OVER", SkBigFont).Height
 
-        myGraphics.FillRectangle(New SolidBrush(MyForm.penAxis.Color), SkxMIN, CInt(SkyMIN + (SkyMAX - SkyMIN) / 2 - szy), SkxMAX - SkxMIN, 2 * szy)
+        Dim BarBrush As New SolidBrush(MyForm.penAxis.Color), TextBrush As New SolidBrush(MyForm.colBG)
+        myGraphics.FillRectangle(BarBrush, SkxMIN, CInt(SkyMIN + (SkyMAX - SkyMIN) / 2 - szy), SkxMAX - SkxMIN, 2 * szy)
 
         If SkPts > MAIN.Config.Test Then
-            myGraphics.DrawString("GAME OVER", SkBigFont, New SolidBrush(MyForm.colBG), SkxMIN + (SkxMAX - SkxMIN) / 2 - szx / 2, SkyMIN + (SkyMAX - SkyMIN) / 2 - szy / 2 - 10)
+            myGraphics.DrawString("GAME OVER", SkBigFont, TextBrush, SkxMIN + (SkxMAX - SkxMIN) / 2 - szx / 2, SkyMIN + (SkyMAX - SkyMIN) / 2 - szy / 2 - 10)
             szx = myGraphics.MeasureString("New High Score!", SkDrFont).Width
-            myGraphics.DrawString("New High Score!", SkDrFont, New SolidBrush(MyForm.colBG), SkxMIN + (SkxMAX - SkxMIN) / 2 - szx / 2, SkyMIN + (SkyMAX - SkyMIN) / 2 - szy / 2 + 25)
+            myGraphics.DrawString("New High Score!", SkDrFont, TextBrush, SkxMIN + (SkxMAX - SkxMIN) / 2 - szx / 2, SkyMIN + (SkyMAX - SkyMIN) / 2 - szy / 2 + 25)
             ' Each tick adds its point after drawing, so SkPts - 1 is the score last shown.
             MAIN.Config.Test = SkPts - 1
         Else
-            myGraphics.DrawString("GAME OVER", SkBigFont, New SolidBrush(MyForm.colBG), SkxMIN + (SkxMAX - SkxMIN) / 2 - szx / 2, SkyMIN + (SkyMAX - SkyMIN) / 2 - szy / 2)
+            myGraphics.DrawString("GAME OVER", SkBigFont, TextBrush, SkxMIN + (SkxMAX - SkxMIN) / 2 - szx / 2, SkyMIN + (SkyMAX - SkyMIN) / 2 - szy / 2)
         End If
+        BarBrush.Dispose()
+        TextBrush.Dispose()
 
 
         MyForm.PictureBox1.BackgroundImage = myBitmap
@@ -365,6 +373,7 @@ Module Mtest
 
         SkX = Nothing
         SkY = Nothing
+        SkPen.Dispose() : SkBr.Dispose()
         SkPen = Nothing
         SkBr = Nothing
 
@@ -373,6 +382,8 @@ Module Mtest
 
         MyForm.DrawLock = False
         MyForm.SKdrawall()
+        ' The graph has replaced the game's picture, so the game's drawing objects can go.
+        myGraphics.Dispose() : myBitmap.Dispose() : SkBitmap.Dispose() : SkDrFont.Dispose() : SkBigFont.Dispose()
         MyForm.MainMenuCheck()
         MyForm = Nothing
     End Sub

@@ -704,14 +704,15 @@ Public Class cChannel
                 Catch ex As Exception
                 End Try
             Next
+            Pen.Dispose()
         End If
 
 
         'Draws Points
         If StylePts Then
 
-            ' With a single colour, one brush serves every point. Otherwise a brush is made per
-            ' point inside the loop.
+            ' With a single colour, one brush serves every point. Otherwise a brush is made and
+            ' released per point inside the loop.
             If Not bColByVal Then
                 PtsBrush = New SolidBrush(MyPen.Color)
             End If
@@ -753,10 +754,12 @@ Public Class cChannel
                     End If
 
                     myGraphics.FillRectangle(PtsBrush, xP - SymbolHWidth / 2, yP - SymbolHWidth / 2, SymbolHWidth, SymbolHWidth)
+                    If bColByVal Then PtsBrush.Dispose()
 
                 Catch ex As Exception
                 End Try
             Next
+            If Not bColByVal Then PtsBrush.Dispose()
         End If
 
     End Sub
@@ -810,6 +813,7 @@ Public Class cChannel
             Catch ex As Exception
             End Try
         Next
+        Pen.Dispose()
 
     End Sub
 
@@ -870,6 +874,7 @@ Public Class cChannel
 
 
                         myGraphics.FillRectangle(ValColBrush, i - SymbolHWidth / 2, j - SymbolHWidth / 2, SymbolHWidth, SymbolHWidth)
+                        ValColBrush.Dispose()
 
                     Catch ex As Exception
 

@@ -626,6 +626,7 @@ Public Class cGraph
     ''' Snapshot for GraphRecall. It must follow DrawGraph and come before any overlay is drawn.
     ''' </summary>
     Private Sub GraphStore()
+        If myBitmap2 IsNot Nothing Then myBitmap2.Dispose()
         myBitmap2 = myBitmap.Clone
     End Sub
 
@@ -743,6 +744,9 @@ Public Class cGraph
                     myGraphics.DrawString(LegText, drawFont, MyForm.brushAx, xMAX - 25, 15 + yRightCount * 15, StrFmtR)
                     yRightCount = yRightCount + 1
                 End If
+                ' The channel's own pen is not disposed; it stays in use.
+                dummyBrush.Dispose()
+                If Channel.ColByVal Then dummypen.Dispose() : MyBrush.Dispose()
             End If
         Next
 
@@ -763,7 +767,7 @@ Public Class cGraph
             If FoundFiles(i) Then yRightCount = yRightCount + 1
         Next i
 
-        myGraphics.FillRectangle(MyForm.brushLeg, xMIN, yMAX - yRightCount * CInt(Config.FontSize * 15 / 8), 5 + yLwidth, yRightCount * 15)
+        myGraphics.FillRectangle(MyForm.brushLeg, xMIN, yMAX - yRightCount * CInt(Config.FontSize * 15 / 8), 5 + yLwidth, yRightCount * CInt(Config.FontSize * 15 / 8))
 
         yRightCount = 0
         For i = 26 To 1 Step -1
@@ -889,6 +893,7 @@ Public Class cGraph
             ' i = 0 is the bottom step (minimum colour) and i = 50 is the top.
             YAch = CInt(yAchs0 + (50 - i) * (yAchs1 - yAchs0 - c) / 50)
             myGraphics.FillRectangle(MyBrush, xWidth - 100, YAch, 7, c)
+            MyBrush.Dispose()
         Next i
         myGraphics.DrawString(sZunit, drawFont, MyForm.brushAx, xWidth - 100, 15)
 
@@ -1320,7 +1325,7 @@ Public Class cGraph
         'Einheiten Ermitteln
 
 
-        If bxAutoInt Then
+        If bXautoUnit Then
             If XlabelByCol Then
                 sXunit = XlabelField.Name
             Else
@@ -1406,6 +1411,7 @@ Public Class cGraph
         Next
 
         ' Rebuilt on every call, so the background mask follows size and axis-width changes.
+        If MyGPath IsNot Nothing Then MyGPath.Dispose()
         MyGPath = New Drawing2D.GraphicsPath
         MyGPath.AddRectangle(New Rectangle(0, 0, PicBox.Size.Width, PicBox.Size.Height))
         MyGPath.AddRectangle(New Rectangle(xMIN, 10, xMAX - xMIN + 1, yMAX - 10 + 1))
@@ -2868,6 +2874,7 @@ Public Class cGraph
         myGraphics.FillRectangle(MyForm.brushLeg, CSng(CInt((xMAX + xMIN) / 2 - MyTextSize.Width / 2)), CSng(CInt((yMAX + 10) / 2)), MyTextSize.Width, MyTextSize.Height)
 
         myGraphics.DrawString(MsgTmrMsg, MyFont, MyForm.brushAx, CSng(CInt((xMAX + xMIN) / 2)), CSng(CInt((yMAX + 10) / 2)), StrFmtC)
+        MyFont.Dispose()
 
         DrawUpdate()
 

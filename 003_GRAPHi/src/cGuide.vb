@@ -100,6 +100,7 @@ Public Class cGuide 'Guides
     ''' </summary>
     Public Sub SelectGuide()
         Dim figX As Single
+        Dim GuidePen As New Pen(MyForm.penPV.Color, MyForm.penPV.Width * 2)
         If MarkerStyle Then 'Single marker
             If (MarkerLeftAxis And MyGraph.yLeft.Count > 0) Or ((Not MarkerLeftAxis) And MyGraph.yRight.Count > 0) Then
                 Dim cAxis As cyAxis
@@ -114,22 +115,24 @@ Public Class cGuide 'Guides
                 x = Math.Round(MyGraph.xMIN + (MyGraph.xMAX - MyGraph.xMIN) * (xVal - MyGraph.xScaleMIN) / (MyGraph.xScaleMAX - MyGraph.xScaleMIN), 0, MidpointRounding.AwayFromZero)
                 y = Math.Round(MyGraph.yMAX - (MyGraph.yMAX - 10) * (figY - cAxis.yScaleMIN) / (cAxis.yScaleMAX - cAxis.yScaleMIN), 0, MidpointRounding.AwayFromZero)
                 ' The 6 x 6 box offset by 3 centres the circle on the point.
-                MyGraph.myGraphics.DrawEllipse(New Pen(MyForm.penPV.Color, MyForm.penPV.Width * 4), x - 3, y - 3, 6, 6) 'Draw marker
+                GuidePen.Width = MyForm.penPV.Width * 4
+                MyGraph.myGraphics.DrawEllipse(GuidePen, x - 3, y - 3, 6, 6) 'Draw marker
             End If
         Else 'X and Y guides
             If xSet Then
                 figX = Math.Round(MyGraph.xMIN + (MyGraph.xMAX - MyGraph.xMIN) * (xVal - MyGraph.xScaleMIN) / (MyGraph.xScaleMAX - MyGraph.xScaleMIN), 0, MidpointRounding.AwayFromZero)
-                MyGraph.myGraphics.DrawLine(New Pen(MyForm.penPV.Color, MyForm.penPV.Width * 2), figX, 10, figX, MyGraph.yMAX) 'Draw guideline
+                MyGraph.myGraphics.DrawLine(GuidePen, figX, 10, figX, MyGraph.yMAX) 'Draw guideline
             End If
             If ylSet And MyGraph.yLeft.Count > 0 Then
                 figX = Math.Round(MyGraph.yMAX - (MyGraph.yMAX - 10) * (ylVal - MyGraph.yLeft.yScaleMIN) / (MyGraph.yLeft.yScaleMAX - MyGraph.yLeft.yScaleMIN), 0, MidpointRounding.AwayFromZero)
-                MyGraph.myGraphics.DrawLine(New Pen(MyForm.penPV.Color, MyForm.penPV.Width * 2), MyGraph.xMIN, figX, MyGraph.xMAX, figX) 'Draw guideline
+                MyGraph.myGraphics.DrawLine(GuidePen, MyGraph.xMIN, figX, MyGraph.xMAX, figX) 'Draw guideline
             End If
             If yrSet And MyGraph.yRight.Count > 0 Then
                 figX = Math.Round(MyGraph.yMAX - (MyGraph.yMAX - 10) * (yrVal - MyGraph.yRight.yScaleMIN) / (MyGraph.yRight.yScaleMAX - MyGraph.yRight.yScaleMIN), 0, MidpointRounding.AwayFromZero)
-                MyGraph.myGraphics.DrawLine(New Pen(MyForm.penPV.Color, MyForm.penPV.Width * 2), MyGraph.xMIN, figX, MyGraph.xMAX, figX) 'Draw guideline
+                MyGraph.myGraphics.DrawLine(GuidePen, MyGraph.xMIN, figX, MyGraph.xMAX, figX) 'Draw guideline
             End If
         End If
+        GuidePen.Dispose()
     End Sub
 
     Private Sub DrawMarker()
@@ -150,7 +153,9 @@ Public Class cGuide 'Guides
         ' This bounds test is inclusive, so a marker exactly on the plot edge is still drawn. It
         ' returns before any text, so an off-plot marker shows neither coordinates nor label.
         If x < MyGraph.xMIN Or x > MyGraph.xMAX Or y < 10 Or y > MyGraph.yMAX Then Exit Sub 'marker not shown
-        MyGraph.myGraphics.DrawEllipse(New Pen(MyForm.penPV.Color, MyForm.penPV.Width * 2), x - 3, y - 3, 6, 6) 'Draw marker
+        Dim MarkerPen As New Pen(MyForm.penPV.Color, MyForm.penPV.Width * 2)
+        MyGraph.myGraphics.DrawEllipse(MarkerPen, x - 3, y - 3, 6, 6) 'Draw marker
+        MarkerPen.Dispose()
 
         If ShowCoords Then
             s = CStr(xVal) 'print x coordinate

@@ -155,7 +155,7 @@ Public Class cSourceFile
             End If
             If i = UnitsRow Then
                 For j = 1 To Col
-                    Units(j) = LineCont(j - 1)
+                    Units(j) = If(j <= LineCont.Length, LineCont(j - 1), "")
                 Next
             End If
         Next
@@ -210,7 +210,7 @@ Public Class cSourceFile
                 If bIsFirst = True Then
                     bIsFirst = False
                     For i = 1 To Col
-                        IsNum(i) = IsNumeric(LineCont(i - 1))
+                        If i <= LineCont.Length Then IsNum(i) = IsNumeric(LineCont(i - 1))
                     Next
                 End If
                 LinesReadCount += 1
@@ -229,8 +229,8 @@ Public Class cSourceFile
                 If ReportProgr = True Then
                     ProgressReportStepCount += 1
                     If ProgressReportStepCount = ProgressStep Then
-                        ' A cancelled load returns False with bLoaded still False.
-                        If MAIN.BGref.CancellationPending Then Return False
+                        ' A cancelled load closes the file and returns False with bLoaded still False.
+                        If MAIN.BGref.CancellationPending Then SrcFile.Close() : Return False
                         ProgressReportStepCount = 0
                     End If
                 End If
@@ -246,13 +246,19 @@ Public Class cSourceFile
                 If bIsFirst = True Then
                     bIsFirst = False
                     For j = 1 To Col
-                        IsNum(j) = IsNumeric(LineCont(j - 1))
+                        If j <= LineCont.Length Then IsNum(j) = IsNumeric(LineCont(j - 1))
                     Next
                 End If
                 LinesReadCount += 1
                 StrList(0).Add(LinesReadCount.ToString)
+                ' As above, fields missing from a short line or past the end of the file are stored
+                ' as "".
                 For j = 1 To Col
-                    StrList(j).Add(LineCont(j - 1))
+                    Try
+                        StrList(j).Add(LineCont(j - 1))
+                    Catch ex As Exception
+                        StrList(j).Add("")
+                    End Try
                 Next
 
 
@@ -261,7 +267,7 @@ Public Class cSourceFile
                     If ProgressReportStepCount = ProgressStep Then
                         ' Percent of the range: i at FirstRow plus half the range reports 50.
                         MAIN.BGref.ReportProgress(CInt((i - FirstRow) / (LastRow - FirstRow) * 100), "")
-                        If MAIN.BGref.CancellationPending Then Return False
+                        If MAIN.BGref.CancellationPending Then SrcFile.Close() : Return False
                         ProgressReportStepCount = 0
                     End If
                 End If
@@ -359,7 +365,7 @@ Public Class cSourceFile
                 ProgressReportStepCount += 1
                 If ProgressReportStepCount = ProgressStep Then
                     MAIN.BGref.ReportProgress(CInt((i - FirstRow) / (LastRow - FirstRow) * 100), "")
-                    If MAIN.BGref.CancellationPending Then Return False
+                    If MAIN.BGref.CancellationPending Then xlsFile.ClosePreservedXlsx() : Return False
                     ProgressReportStepCount = 0
                 End If
             End If

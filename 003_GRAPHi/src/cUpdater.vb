@@ -105,6 +105,8 @@ Public Class cUpdater
             sbVersion.AppendLine(" ")
         Next
         Msg = sbVersion.ToString
+        ' An empty changelog has no latest version.
+        If NewChangelog.Count = 0 Then Exit Sub
         NewVersion = NewChangelog.Item(NewChangelog.Count - 1)(0)
         NewUpdateVersion = NewChangelog.Count - 1
     End Sub
@@ -190,7 +192,7 @@ Public Class cUpdater
                         MENUfound = True
                     Loop
                     ' Drops the trailing ", ".
-                    MAIN.MENSAlines(Zeilennr) = Left(LineCopy, Len(LineCopy) - 2)
+                    MAIN.MENSAlines(Zeilennr) = Left(LineCopy, Math.Max(Len(LineCopy) - 2, 0))
                     LastLineNr = Zeilennr
                 End If
             End While

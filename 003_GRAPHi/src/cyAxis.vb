@@ -428,6 +428,8 @@ Public Class cyAxis
             ' The rotation makes the left caption read from bottom to top.
             bmp.RotateFlip(RotateFlipType.Rotate180FlipNone)
             myGraphics.DrawImage(bmp, 10, CInt(labelY - textSize.Width / 2))
+            bmpGraphics.Dispose()
+            bmp.Dispose()
         Else
             myGraphics.DrawString(unitText, MyGraph.drawFont, MyForm.brushAx, MyGraph.xMaxPlus - 25, labelY, MAIN.StrFmtVertC)
         End If

@@ -300,20 +300,37 @@ Public Class PlotTests
         Assert.Equal(5.0!, G.yLeft.Interval)
         Assert.True(G.yLeft.Grid)
         Assert.Equal("mm", G.yLeft.Unit)
+        ' An empty or non-numeric value keeps the dialog open and the axis as it was.
+        Dim Refused As Boolean
+        GRAPHiApp.OnDialog(Of F_AxisOpt)(Sub(D)
+                                             D.TBmin.Text = "" : D.TBmax.Text = "x"
+                                             Try
+                                                 D.OK_Button.PerformClick()
+                                                 Refused = D.Visible
+                                             Catch
+                                             End Try
+                                             D.Cancel_Button.PerformClick()
+                                         End Sub)
+        Mouse("OnMouseDoubleClick", MouseButtons.Left, -0.05, 0.5)
+        Assert.True(Refused)
+        Assert.Equal(-5.0!, G.yLeft.yScaleMIN)
 
-        ' Edit Axis... on the X axis: labels from column b, locked.
+        ' Edit Axis... on the X axis: labels from column b, locked, a unit of its own.
         GRAPHiApp.OnDialog(Of F_AxisOpt)(Sub(D)
                                              Assert.Equal("X Axis", D.Text)
                                              Pick(3)
                                              D.RbLbByCol.PerformClick()
                                              D.CbLocked.Checked = True
+                                             D.CbAutoUnit.Checked = False : D.TbUnit.Text = "s"
                                              D.OK_Button.PerformClick()
                                          End Sub)
         AxisMenu(0.5, 1.05, F.CMaxEdit)
         Assert.True(G.XlabelByCol)
         Assert.Equal(3, G.XlabelField.ColNr)
         Assert.True(G.xLocked)
-        G.XlabelByCol = False : G.xLocked = False : G.yLeft.Grid = False : G.yLeft.AutoInt = True : G.yLeft.AutoUnit = True
+        Plot(2, 1, 3) ' a new channel keeps the typed unit
+        Assert.Equal("s", G.xUnit)
+        G.XlabelByCol = False : G.xLocked = False : G.xAutoUnit = True : G.yLeft.Grid = False : G.yLeft.AutoInt = True : G.yLeft.AutoUnit = True
 
         ' A double-click in the empty right margin (no right axis) opens no dialog.
         Dim Opened As Boolean

@@ -215,6 +215,12 @@ Public Class SessionTests
             F.lockYL(False)
             F2.ToolStripBtYL.PerformClick()
             Assert.False(F.SyncYLChecked)
+            ' Switching X sync on hands this window's X lock to the partner.
+            F.MyGRAPH.xLocked = True
+            F.ToolStripBtX.PerformClick()
+            Assert.True(F.MyGRAPH.xLocked And F2.MyGRAPH.xLocked)
+            F.ToolStripBtX.PerformClick()
+            F.MyGRAPH.xLocked = False
 
             Key(F2, Keys.Control Or Keys.W)
             GRAPHiApp.Pump()
@@ -291,6 +297,21 @@ Public Class SessionTests
         Assert.EndsWith("/Documentation/HTML Manual/mainwindow.html", Opened(0))
         Assert.EndsWith("/Documentation/Ncalc functions.pdf", Opened(1))
         Assert.True(File.Exists(Opened(0).Substring("xdg-open: ".Length)))
+        ' With an empty changelog About still opens, with no versions listed.
+        Dim Changelog As String = MAIN.MyPath & "config\Changelog.txt"
+        Dim Kept() As Byte = File.ReadAllBytes(Changelog)
+        Try
+            File.WriteAllText(Changelog, "")
+            Seen = Nothing
+            GRAPHiApp.OnDialog(Of F_Update)(Sub(D)
+                                                Seen = D.RichTextBox1.Text
+                                                D.BtClose.PerformClick()
+                                            End Sub)
+            F.AboutGRAPHiToolStripMenuItem.PerformClick()
+            Assert.Equal("", Seen)
+        Finally
+            File.WriteAllBytes(Changelog, Kept)
+        End Try
     End Sub
 
     <Fact>
@@ -306,6 +327,16 @@ Public Class SessionTests
                                     End Sub, Function(B) B.GetType().Name = "DialogForm")
         Key(F, Keys.Shift Or Keys.F1) ' source dialog for A
         Assert.True(Mtest.bSkRunning)
+        ' Two steps right, then a round of ten steps back onto the tail's last point: game over.
+        F.TimerFileLoad.Stop()
+        Dim Crashed As FieldInfo = GetType(Mtest).GetField("SkCrash", BindingFlags.NonPublic Or BindingFlags.Static)
+        Dim Turns As New Dictionary(Of Integer, Keys) From {{3, Keys.Down}, {5, Keys.Right}, {8, Keys.Up}, {10, Keys.Left}}
+        For T = 1 To 12
+            Assert.False(CBool(Crashed.GetValue(Nothing)))
+            If Turns.ContainsKey(T) Then Key(F.SourceBox, Turns(T))
+            Mtest.SkTick()
+        Next
+        Assert.True(CBool(Crashed.GetValue(Nothing)))
         Key(F.SourceBox, Keys.Escape)
         Assert.False(Mtest.bSkRunning)
         Assert.False(MAIN.Source(1).Loaded)

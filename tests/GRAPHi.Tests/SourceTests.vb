@@ -241,16 +241,13 @@ Public Class SourceTests
         ' Each case changes the loaded settings, then Load; the dialog stays open with a status.
         ' Path, columns, first line, last line ("" = read to EOF).
         Dim Cases()() As String = {({"", "2", "2", ""}), ({P & ".missing", "2", "2", ""}), ({P, "0", "2", ""}),
-                                   ({P, "2", "4", "3"}), ({P, "2", "2", "9"})}
+                                   ({P, "2", "4", "3"})}
         Dim Status As New List(Of String)
-        Dim Box As List(Of String) = Nothing
         Dim RunCase As Action(Of Integer) = Nothing
         RunCase = Sub(i)
                       OnSrcDialog(Sub(D)
                                       If i > 0 Then Status.Add(D.StatusLabel.Text)
                                       If i = Cases.Length Then D.Cancel_Button.PerformClick() : Return
-                                      ' A file shorter than the last line fails on the worker.
-                                      If i = Cases.Length - 1 Then Box = GRAPHiApp.AnswerMessageBox()
                                       D.TBfile.Text = Cases(i)(0)
                                       D.TBcol.Text = Cases(i)(1)
                                       D.TBrowFirst.Text = Cases(i)(2)
@@ -264,9 +261,26 @@ Public Class SourceTests
         RunCase(0)
         F.SourceBox.SelectedIndex = 1
         F.CMsrcEdit.PerformClick()
-        Assert.Equal(Enumerable.Repeat("Error loading file! Check Config and Filepath.", 4).Concat({"Error loading file!"}), Status)
-        Assert.StartsWith("Error:", Box.Single())
+        Assert.Equal(Enumerable.Repeat("Error loading file! Check Config and Filepath.", 4), Status)
         Assert.Equal(" A | (!) bad.csv", Item(1))
+
+        ' Lines 2 to 4 loaded, then the file loses a field and a line: Reload gives gaps for what is
+        ' missing, with the fixed last line and read to the end alike.
+        OnSrcDialog(Sub(D)
+                        D.TBfile.Text = P : D.TBcol.Text = "2" : D.TBrowFirst.Text = "2"
+                        D.ChboxReadToEnd.Checked = False : D.TBrowLast.Text = "4"
+                        D.OK_Button.PerformClick()
+                    End Sub)
+        F.SourceBox.SelectedIndex = 1
+        F.CMsrcEdit.PerformClick()
+        File.WriteAllLines(P, {"x,y", "1", "2,2"})
+        F.SourceBox.SelectedIndex = 1
+        F.ReloadToolStripMenuItem.PerformClick()
+        Assert.Equal(New Single?() {Nothing, 2, Nothing}, MAIN.Source(1).GetCol(2))
+        MAIN.Source(1).ReadToEnd = True
+        F.SourceBox.SelectedIndex = 1
+        F.ReloadToolStripMenuItem.PerformClick()
+        Assert.Equal(New Single?() {Nothing, 2}, MAIN.Source(1).GetCol(2))
     End Sub
 
 End Class
