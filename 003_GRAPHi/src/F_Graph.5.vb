@@ -241,9 +241,9 @@ Partial Public Class F_Graph
             MainMenuCheck()
             SkInit(Me)
         End If
-        SrcDlog.Dispose()
         ' The return value follows the dialog's OK result, not the load result.
-        Return SrcDlog.DialogResult = Windows.Forms.DialogResult.OK
+        LoadSrc = SrcDlog.DialogResult = Windows.Forms.DialogResult.OK
+        SrcDlog.Dispose()
     End Function
     Private Sub RemoveSource(ByVal SID As Short)
         If SID = 0 Then Exit Sub ' <-------------------- Exit !!!!!
@@ -269,6 +269,8 @@ Partial Public Class F_Graph
             SrcDlog.StartPosition = FormStartPosition.CenterParent
             SrcDlog.ShowDialog()
             Result = SrcDlog.Result
+            ' As in LoadSrc, the slot the dialog loaded into replaces the requested one.
+            SrcId = SrcDlog.SID
             SrcDlog.Dispose()
             ' The first cancelled or failed file stops the batch. Later files are not loaded, and
             ' pre-configuration and the full redraw are skipped.
@@ -276,8 +278,6 @@ Partial Public Class F_Graph
                 LoadState = False
                 Exit For
             Else
-                ' As in LoadSrc, the slot the dialog loaded into replaces the requested one.
-                SrcId = SrcDlog.SID
                 SrcUpdateAll(SrcId, tSrcLoad.Loaded)
                 SrcId += CShort(1)
                 If SrcId > 26 Then SrcId = 1
