@@ -30,7 +30,7 @@ Public Class F_ChConfig
         MyChannel = MyGraph.Channels(MyID)
     End Sub
 
-    Private Sub F_ChannelConfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub F_ChConfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Init()
     End Sub
 
@@ -98,7 +98,7 @@ Public Class F_ChConfig
             ButLeftRight.Text = "RIGHT"
         End If
 
-        ChDelaunay.Checked = MyChannel.DelaunyEnabled
+        ChDelaunay.Checked = MyChannel.DelaunayEnabled
 
         MeInit = True
     End Sub
@@ -263,7 +263,7 @@ Public Class F_ChConfig
         End If
     End Sub
 
-    Private Sub RbLnWfix_CheckedChanged(sender As Object, e As System.EventArgs) Handles RbWidthFix.CheckedChanged
+    Private Sub RbWidthFix_CheckedChanged(sender As Object, e As System.EventArgs) Handles RbWidthFix.CheckedChanged
         If MeInit = False Then Exit Sub
         If RbWidthFix.Checked Then
             LbWiByValColName.Text = "-"
@@ -279,12 +279,12 @@ Public Class F_ChConfig
     ''' Handles Click rather than CheckedChanged so the picker opens on every click, even when the
     ''' button is already checked.
     ''' </summary>
-    Private Sub RbLnWval_Click(sender As Object, e As System.EventArgs) Handles RbWidthByVal.Click
+    Private Sub RbWidthByVal_Click(sender As Object, e As System.EventArgs) Handles RbWidthByVal.Click
 
         If MyChannel.WidthByVal Then
             MAIN.Fieldpicker.PickedField.SID = MyChannel.fWidth.SID
         Else
-            ' When not yet coloured by value, the picker starts on the Y start source.
+            ' When the width is not yet by value, the picker starts on the Y start source.
             MAIN.Fieldpicker.PickedField.SID = MyChannel.fYS.SID
         End If
         MAIN.Fieldpicker.PickedField.ColNr = MyChannel.fWidth.ColNr
@@ -369,7 +369,7 @@ Public Class F_ChConfig
     Private Sub ChDelaunay_CheckedChanged(sender As Object, e As System.EventArgs) Handles ChDelaunay.CheckedChanged
 
         If MeInit = False Then Exit Sub
-        MyChannel.DelaunyEnabled = ChDelaunay.Checked
+        MyChannel.DelaunayEnabled = ChDelaunay.Checked
 
         If MyChannel.ColByVal Then
             ' Re-applies the same color field so color by value is set up again under the new
@@ -400,7 +400,7 @@ Public Class F_ChConfig
         MyGraph.DrawAll()
     End Sub
 
-    Private Sub BtXE_Click(sender As Object, e As System.EventArgs) Handles BtXYE.Click
+    Private Sub BtXYE_Click(sender As Object, e As System.EventArgs) Handles BtXYE.Click
 
         MAIN.FieldpickerDual.PickedFieldX.SID = MyChannel.fXE.SID
         MAIN.FieldpickerDual.PickedFieldX.ColNr = MyChannel.fXE.ColNr
@@ -455,7 +455,7 @@ Public Class F_ChConfig
         MyGraph.DrawAll()
     End Sub
 
-    Private Sub F_ChannelConfig_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub F_ChConfig_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Windows.Forms.Keys.Escape Then Me.Close()
     End Sub
 

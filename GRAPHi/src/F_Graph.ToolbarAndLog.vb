@@ -108,9 +108,9 @@ Partial Public Class F_Graph
 
             Next
 
-            For Each replayForm As F_Graph In FormList
+            For Each GraphForm As F_Graph In FormList
 
-                replayForm.Close()
+                GraphForm.Close()
 
             Next
 
@@ -239,12 +239,12 @@ Partial Public Class F_Graph
                     For Each KVPGr As KeyValuePair(Of Integer, cGraph) In SyncGraphsYL
                         If KVPGr.Key <> MyID Then
 
-                            ' The other graph's range is taken only if it is positive (YVal above
+                            ' The other graph's range is taken only if it is positive (yScaleMAX above
                             ' yScaleMIN). Either way the loop stops after the first other member,
                             ' so a zero or inverted range leaves this graph's scale unchanged.
-                            If KVPGr.Value.yLeft.YVal - KVPGr.Value.yLeft.yScaleMIN > 0 Then
+                            If KVPGr.Value.yLeft.yScaleMAX - KVPGr.Value.yLeft.yScaleMIN > 0 Then
 
-                                MyGRAPH.SyncYLrec(KVPGr.Value.yLeft.yScaleMIN, KVPGr.Value.yLeft.YVal)
+                                MyGRAPH.SyncYLrec(KVPGr.Value.yLeft.yScaleMIN, KVPGr.Value.yLeft.yScaleMAX)
                                 Exit For
 
                             Else
@@ -328,12 +328,12 @@ Partial Public Class F_Graph
 
                         If KVPGr.Key <> MyID Then
 
-                            ' Only a positive range (YVal above yScaleMIN) of the first other
+                            ' Only a positive range (yScaleMAX above yScaleMIN) of the first other
                             ' synced graph is taken over. Otherwise this graph keeps its own
                             ' scale.
-                            If KVPGr.Value.yRight.YVal - KVPGr.Value.yRight.yScaleMIN > 0 Then
+                            If KVPGr.Value.yRight.yScaleMAX - KVPGr.Value.yRight.yScaleMIN > 0 Then
 
-                                MyGRAPH.SyncYRrec(KVPGr.Value.yRight.yScaleMIN, KVPGr.Value.yRight.YVal)
+                                MyGRAPH.SyncYRrec(KVPGr.Value.yRight.yScaleMIN, KVPGr.Value.yRight.yScaleMAX)
                                 Exit For
 
                             Else
@@ -458,7 +458,7 @@ Partial Public Class F_Graph
 
 #End Region
 
-    Private Sub ToolStripSplitBtTools_ButtonClick_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SettingsToolStripMenuItem.Click
+    Private Sub SettingsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SettingsToolStripMenuItem.Click
 
         Dim SchriftarttGeändert As Boolean = False
 
@@ -652,26 +652,26 @@ Partial Public Class F_Graph
 
         Dim GraphAligned As Boolean
 
-        Dim DixL As Integer = Me.Location.X
-        Dim DixT As Integer = Me.Location.Y
+        Dim AreaL As Integer = Me.Location.X
+        Dim AreaT As Integer = Me.Location.Y
 
-        Dim Dix_Width As Integer
-        Dim Dix_Height As Integer
+        Dim AreaWidth As Integer
+        Dim AreaHeight As Integer
         Dim ScrWorkArea As Rectangle
 
         Dim FormID As Integer
 
-        Dim GRAPHaddOn As KeyValuePair(Of Integer, F_Graph)
+        Dim KVP As KeyValuePair(Of Integer, F_Graph)
 
         If GFORMS.Count = 2 And Not RemoteCall Then
 
             GraphAligned = True
 
-            For Each GRAPHaddOn In GFORMS
+            For Each KVP In GFORMS
 
-                If GRAPHaddOn.Key <> MyID Then
+                If KVP.Key <> MyID Then
 
-                    FormID = GRAPHaddOn.Key
+                    FormID = KVP.Key
 
                     Exit For
 
@@ -695,10 +695,10 @@ Partial Public Class F_Graph
 
             ' The target monitor is the one holding the window's centre. If no working area
             ' contains it, ScrWorkArea keeps the last screen scanned.
-            If DixL + Me.Width / 2 >= ScrWorkArea.X And _
-                DixT + Me.Height / 2 >= ScrWorkArea.Y And _
-                DixL + Me.Width / 2 <= ScrWorkArea.X + ScrWorkArea.Width And _
-                DixT + Me.Height / 2 <= ScrWorkArea.Y + ScrWorkArea.Height Then
+            If AreaL + Me.Width / 2 >= ScrWorkArea.X And _
+                AreaT + Me.Height / 2 >= ScrWorkArea.Y And _
+                AreaL + Me.Width / 2 <= ScrWorkArea.X + ScrWorkArea.Width And _
+                AreaT + Me.Height / 2 <= ScrWorkArea.Y + ScrWorkArea.Height Then
 
                 Exit For
 
@@ -706,16 +706,16 @@ Partial Public Class F_Graph
 
         Next
 
-        DixL = ScrWorkArea.X
-        DixT = ScrWorkArea.Y
+        AreaL = ScrWorkArea.X
+        AreaT = ScrWorkArea.Y
 
         'Groesse
-        Dix_Width = fRund(ScrWorkArea.Width * Config.WidthScale / 100)
-        Dix_Height = fRund(ScrWorkArea.Height * Config.HeightScale / 100)
+        AreaWidth = fRund(ScrWorkArea.Width * Config.WidthScale / 100)
+        AreaHeight = fRund(ScrWorkArea.Height * Config.HeightScale / 100)
 
         'Standardposition umgeben von Weissraum
-        DixL += fRund((ScrWorkArea.Width - Dix_Width) / 2)
-        DixT += fRund((ScrWorkArea.Height - Dix_Height) / 2)
+        AreaL += fRund((ScrWorkArea.Width - AreaWidth) / 2)
+        AreaT += fRund((ScrWorkArea.Height - AreaHeight) / 2)
 
 
         Select Case Style
@@ -723,12 +723,12 @@ Partial Public Class F_Graph
             Case tAlignStyle.horz2
 
                 ' "/" gives a Double, which is converted to Integer on assignment with rounding to
-                ' even. A Dix_Height of 1001 gives a half height of 500.
-                Me.Size = New Size(Dix_Width, Dix_Height / 2)
+                ' even. A AreaHeight of 1001 gives a half height of 500.
+                Me.Size = New Size(AreaWidth, AreaHeight / 2)
 
                 If Pos = tAlignPos.Top Then
 
-                    Me.Location = New Point(DixL, DixT)
+                    Me.Location = New Point(AreaL, AreaT)
 
                     If GraphAligned Then
 
@@ -737,7 +737,7 @@ Partial Public Class F_Graph
                     End If
                 Else
 
-                    Me.Location = New Point(DixL, DixT + Dix_Height / 2)
+                    Me.Location = New Point(AreaL, AreaT + AreaHeight / 2)
 
                     If GraphAligned Then
 
@@ -749,11 +749,11 @@ Partial Public Class F_Graph
 
             Case tAlignStyle.vert2
 
-                Me.Size = New Size(Dix_Width / 2, Dix_Height)
+                Me.Size = New Size(AreaWidth / 2, AreaHeight)
 
                 If Pos = tAlignPos.Left Then
 
-                    Me.Location = New Point(DixL, DixT)
+                    Me.Location = New Point(AreaL, AreaT)
 
                     If GraphAligned Then
 
@@ -763,7 +763,7 @@ Partial Public Class F_Graph
 
                 Else
 
-                    Me.Location = New Point(DixL + Dix_Width / 2, DixT)
+                    Me.Location = New Point(AreaL + AreaWidth / 2, AreaT)
 
                     If GraphAligned Then
 
@@ -775,18 +775,18 @@ Partial Public Class F_Graph
 
             Case tAlignStyle.quad
 
-                Me.Size = New Size(Dix_Width / 2, Dix_Height / 2)
+                Me.Size = New Size(AreaWidth / 2, AreaHeight / 2)
 
                 Select Case Pos
 
                     Case Is = tAlignPos.LeftTop 'Alle 4 in den Ecken
-                        Me.Location = New Point(DixL, DixT)
+                        Me.Location = New Point(AreaL, AreaT)
                     Case Is = tAlignPos.RightTop
-                        Me.Location = New Point(DixL + Dix_Width / 2, DixT)
+                        Me.Location = New Point(AreaL + AreaWidth / 2, AreaT)
                     Case Is = tAlignPos.LeftBot
-                        Me.Location = New Point(DixL, DixT + Dix_Height / 2)
+                        Me.Location = New Point(AreaL, AreaT + AreaHeight / 2)
                     Case Else
-                        Me.Location = New Point(DixL + Dix_Width / 2, DixT + Dix_Height / 2)
+                        Me.Location = New Point(AreaL + AreaWidth / 2, AreaT + AreaHeight / 2)
 
                 End Select
 
@@ -1111,7 +1111,7 @@ Partial Public Class F_Graph
     Public Sub LogPathRemove(ByRef LogEntry As cLogEntry)
 
 
-        Dim LogItem As New cLogEntry
+        Dim LogItem As cLogEntry
         Dim LogItmNr As Integer
 
         If Not Me.Visible Then

@@ -56,7 +56,7 @@ Public Class cChannel
     Public fColor As New cFieldID
     Public fWidth As New cFieldID
 
-    Public DelaunyEnabled As Boolean
+    Public DelaunayEnabled As Boolean
     Private DelMap As cDelaunayMap
 
 
@@ -105,7 +105,7 @@ Public Class cChannel
         fColor.SID = 1
         fColor.ColNr = -1
 
-        DelaunyEnabled = False
+        DelaunayEnabled = False
 
     End Sub
 
@@ -346,7 +346,7 @@ Public Class cChannel
         ' The triangulation is rebuilt only if it is enabled and colour-by-value is on. It must
         ' also be an active channel, or this must be the Init pass, which runs before bActive is
         ' set.
-        If DelaunyEnabled And bColByVal And (bActive Or InitCall) Then
+        If DelaunayEnabled And bColByVal And (bActive Or InitCall) Then
 
             SetDelaunay()
 
@@ -394,8 +394,8 @@ Public Class cChannel
 
             Dim TempArWidthOrig() As Single? = Source(SID).GetCol(Col)
             ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
-            Dim zMax As Single = TempArWidthOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
-            Dim zMin As Single = zMax
+            Dim wMax As Single = TempArWidthOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            Dim wMin As Single = wMax
             ArDim = UBound(TempArWidthOrig)
             ReDim ArWidthNorm(ArDim)
             ReDim ArWidth(ArDim)
@@ -408,11 +408,11 @@ Public Class cChannel
                 ArWidth(i) = TempArWidthOrig(i)
 
                 If ArWidth(i) IsNot Nothing Then
-                    If ArWidth(i) > zMax Then
-                        zMax = ArWidth(i)
+                    If ArWidth(i) > wMax Then
+                        wMax = ArWidth(i)
                     End If
-                    If ArWidth(i) < zMin Then
-                        zMin = ArWidth(i)
+                    If ArWidth(i) < wMin Then
+                        wMin = ArWidth(i)
                     End If
                 End If
 
@@ -420,9 +420,9 @@ Public Class cChannel
 
             ' A flat range is widened by 1 each way. Every row then normalises to 0.5 instead of
             ' dividing by zero.
-            If zMax - zMin = 0 Then
-                zMax += 1
-                zMin -= 1
+            If wMax - wMin = 0 Then
+                wMax += 1
+                wMin -= 1
             End If
 
             For i = 0 To ArDim
@@ -431,7 +431,7 @@ Public Class cChannel
                 Else
                     ' Maps the column onto 0..1. For example, a range 2..10 and a value 6 give
                     ' 0.5. Nothing rows stay Nothing.
-                    ArWidthNorm(i) = (ArWidth(i) - zMin) / (zMax - zMin)
+                    ArWidthNorm(i) = (ArWidth(i) - wMin) / (wMax - wMin)
                 End If
             Next i
 
@@ -469,25 +469,24 @@ Public Class cChannel
 
             fYE.SetBySrc(YtoSID, YtoCol)
 
-            ' Despite its name this array holds the Y end column, read from YtoSID.
-            Dim TempArXEnd() As Single? = Source(YtoSID).GetCol(YtoCol)
+            Dim TempArYendOrig() As Single? = Source(YtoSID).GetCol(YtoCol)
 
             Dim YENDMAX As Single, YENDMIN As Single
 
             ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
-            YENDMIN = TempArXEnd.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            YENDMIN = TempArYendOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
             YENDMAX = YENDMIN
 
-            ArDim = UBound(TempArXEnd)
+            ArDim = UBound(TempArYendOrig)
             ReDim ArYend(ArDim)
 
             Dim i As Integer
 
-            ArYend(0) = TempArXEnd(0)
+            ArYend(0) = TempArYendOrig(0)
 
             For i = 1 To ArDim
 
-                ArYend(i) = TempArXEnd(i)
+                ArYend(i) = TempArYendOrig(i)
                 If ArYend(i) > YENDMAX Then
                     YENDMAX = ArYend(i)
                 End If
@@ -518,22 +517,21 @@ Public Class cChannel
             fXE.SetBySrc(XtoSID, XtoCol)
 
 
-            ' Despite its name this array holds the X end column, read from XtoSID.
-            Dim TempArYEND() As Single? = Source(XtoSID).GetCol(XtoCol)
+            Dim TempArXendOrig() As Single? = Source(XtoSID).GetCol(XtoCol)
             Dim XENDMIN, XENDMAX As Single
 
             ' Seeded from the first row with a value; an empty row 0 would give 0 or fail.
-            XENDMIN = TempArYEND.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
+            XENDMIN = TempArXendOrig.FirstOrDefault(Function(v) v.HasValue).GetValueOrDefault
             XENDMAX = XENDMIN
 
-            ArDim = UBound(TempArYEND)
+            ArDim = UBound(TempArXendOrig)
             ReDim ArXend(ArDim)
 
-            ArXend(0) = TempArYEND(0)
+            ArXend(0) = TempArXendOrig(0)
 
             For i = 1 To ArDim
 
-                ArXend(i) = TempArYEND(i)
+                ArXend(i) = TempArXendOrig(i)
 
                 If ArXend(i) > XENDMAX Then
                     XENDMAX = ArXend(i)
@@ -590,7 +588,7 @@ Public Class cChannel
         Dim xScaleMIN As Single = MyGraph.xScaleMIN
         Dim xScaleMAX As Single = MyGraph.xScaleMAX
 
-        If DelaunyEnabled And bColByVal Then
+        If DelaunayEnabled And bColByVal Then
 
             DrawDelaunay(20)
 
@@ -652,7 +650,7 @@ Public Class cChannel
 
         ' The colour map is painted first, at 5-pixel cells, so lines and points land on top of
         ' it.
-        If DelaunyEnabled And bColByVal Then
+        If DelaunayEnabled And bColByVal Then
             DrawDelaunay(5)
         End If
 
@@ -914,7 +912,6 @@ Public Class cChannel
     ''' </summary>
     Public Sub PickRow(ByVal i As Integer)
 
-        Dim NameRefP As String
         Dim xpos As Long, ypos As Long
         Dim RefPtext As String
         Dim XRefP As Single
@@ -934,12 +931,12 @@ Public Class cChannel
             Exit Sub
         End Try
 
-        NameRefP = XRefP & " " & fXS.Unit & vbNewLine & YRefP & " " & fYS.Unit
+        RefPtext = XRefP & " " & fXS.Unit & vbNewLine & YRefP & " " & fYS.Unit
         If bWidthByVal Then
-            NameRefP = NameRefP & vbNewLine & fWidth.Header & " = " & ArWidth(i).ToString & " " & fWidth.Unit
+            RefPtext = RefPtext & vbNewLine & fWidth.Header & " = " & ArWidth(i).ToString & " " & fWidth.Unit
         End If
         If bColByVal Then
-            NameRefP = NameRefP & vbNewLine & fColor.Header & " = " & ArColor(i).ToString & " " & fColor.Unit
+            RefPtext = RefPtext & vbNewLine & fColor.Header & " = " & ArColor(i).ToString & " " & fColor.Unit
         End If
 
         xpos = Math.Round(xMIN + (xMAX - xMIN) * (XRefP - xScaleMIN) / (xScaleMAX - xScaleMIN), 0, MidpointRounding.AwayFromZero)
@@ -951,8 +948,6 @@ Public Class cChannel
         ElseIf (ypos < 10 Or ypos > yMAX) Then
             Exit Sub
         End If
-
-        RefPtext = NameRefP
 
         Dim NameSize As SizeF
 
@@ -1001,7 +996,7 @@ Public Class cChannel
         Dim YPixForText As Integer
         Dim xPixForText As Integer
         Dim YforColor As Single
-        Dim lowerSide As Single
+        Dim leastDist As Single
         Dim flagNoPointAble As Boolean = True
 
         Dim xScaleMIN As Single = MyGraph.xScaleMIN
@@ -1012,7 +1007,7 @@ Public Class cChannel
 
         ' With the colour map on, the label shows the interpolated value at the click position. No
         ' nearest row is searched and no row is sent on.
-        If bColByVal And DelaunyEnabled Then
+        If bColByVal And DelaunayEnabled Then
 
             Try
 
@@ -1064,10 +1059,10 @@ Public Class cChannel
                     If flagNoPointAble Then
                         flagNoPointAble = False
                         NearestP = j
-                        lowerSide = CurrDist
-                    ElseIf CurrDist < lowerSide Then
+                        leastDist = CurrDist
+                    ElseIf CurrDist < leastDist Then
                         NearestP = j
-                        lowerSide = CurrDist
+                        leastDist = CurrDist
                     End If
 
                 End If
@@ -1149,7 +1144,7 @@ Public Class cChannel
         Dim NearestP As Integer
         Dim YPixForText As Integer
         Dim xPixForText As Integer
-        Dim lowerSide As Single
+        Dim leastDist As Single
         Dim flagNoPointAble As Boolean = True
 
         Dim xRefPend As Single
@@ -1187,10 +1182,10 @@ Public Class cChannel
                     If flagNoPointAble Then
                         flagNoPointAble = False
                         NearestP = j
-                        lowerSide = CurrDist
-                    ElseIf CurrDist < lowerSide Then
+                        leastDist = CurrDist
+                    ElseIf CurrDist < leastDist Then
                         NearestP = j
-                        lowerSide = CurrDist
+                        leastDist = CurrDist
                     End If
 
                 End If
@@ -1666,7 +1661,6 @@ Public Class cChannel
     Public ReadOnly Property ButName()
         Get
             Dim xName As String = ""
-            Dim SourceName As String = ""
             ' Prefixes the source letter by SID. For example, SID 1 and header "Speed" give
             ' "[A]Speed", and SID 0 gives "f". A SID above 26 makes Substring throw.
             Dim ypName As String = "[" & "fABCDEFGHIJKLMNOPQRSTUVWXYZ".Substring(fYS.SID, 1) & "]" & fYS.Header
@@ -1689,7 +1683,6 @@ Public Class cChannel
     Public ReadOnly Property ButNameXYE()
         Get
             Dim xName As String = ""
-            Dim SourceName As String = ""
             Dim ypName As String = "[" & "fABCDEFGHIJKLMNOPQRSTUVWXYZ".Substring(fYE.SID, 1) & "]" & fYE.Header
 
             If bXYmode Then

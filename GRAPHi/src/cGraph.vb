@@ -48,7 +48,7 @@ Public Class cGraph
     ''' </summary>
     Public WinSet As Boolean
 
-    Private X_1 As Single
+    Private xFirstTick As Single
     Private xDec As Int16
     Private bXmode, bZmode As Boolean
     Private sxInterval As Single
@@ -308,12 +308,12 @@ Public Class cGraph
                 yLeft.yScaleMIN = MiY - yDelta
                 ' The default property of cyAxis, called with False, is the upper bound here. The
                 ' sync receivers write it with True.
-                yLeft(False) = MaY + OverScaleYfactor * yDelta
+                yLeft.yScaleMAX = MaY + OverScaleYfactor * yDelta
                 ' A locked axis does not push its range to the other graphs.
                 If Not yLeft.Locked Then SyncYLsend()
             Else
                 yRight.yScaleMIN = MiY - yDelta
-                yRight(False) = MaY + OverScaleYfactor * yDelta
+                yRight.yScaleMAX = MaY + OverScaleYfactor * yDelta
                 If Not yRight.Locked Then SyncYRsend()
             End If
         Else
@@ -402,12 +402,12 @@ Public Class cGraph
     Private Sub SetZoomBox(ByVal x As Integer, ByVal y As Integer, ByVal FirstPoint As Boolean)
 
         Dim i1 As Short
-        Dim xMox As Single
-        Dim ZmMa As Single
+        Dim xNewMin As Single
+        Dim zNewMax As Single
 
         ' Pixel limits of the colour bar, the same 40 and yMAX-10 that DrawZaxis uses.
-        Dim ZollMi As Int32 = 40
-        Dim ZollMa As Int32 = yMAX - 10
+        Dim ZlegTop As Int32 = 40
+        Dim ZlegBottom As Int32 = yMAX - 10
 
         If FirstPoint Then
             Call GetZone(x, y)
@@ -416,8 +416,8 @@ Public Class cGraph
             newX1 = x
 
             If bMoveZleg Then
-                If newY1 > ZollMa Then newY1 = ZollMa
-                If newY1 < ZollMi Then newY1 = ZollMi
+                If newY1 > ZlegBottom Then newY1 = ZlegBottom
+                If newY1 < ZlegTop Then newY1 = ZlegTop
             End If
 
             WinSet = True
@@ -440,12 +440,12 @@ Public Class cGraph
                     Exit Sub
                 End If
 
-                ' The new minimum goes into xMox first, because the next line still needs the old
+                ' The new minimum goes into xNewMin first, because the next line still needs the old
                 ' MyxScaleMIN. Example: plot 50..650 px, scale 0..300, box 110..230 px gives
                 ' 30..90.
-                xMox = (newX1 - xMIN) * (MyxScaleMAX - MyxScaleMIN) / (xMAX - xMIN) + MyxScaleMIN
+                xNewMin = (newX1 - xMIN) * (MyxScaleMAX - MyxScaleMIN) / (xMAX - xMIN) + MyxScaleMIN
                 MyxScaleMAX = (i1 - xMIN) * (MyxScaleMAX - MyxScaleMIN) / (xMAX - xMIN) + MyxScaleMIN
-                MyxScaleMIN = xMox
+                MyxScaleMIN = xNewMin
                 ' A box that rounds to a zero span is widened, since every pixel mapping divides
                 ' by the span.
                 If MyxScaleMAX = MyxScaleMIN Then MyxScaleMAX = MyxScaleMAX + 5
@@ -464,17 +464,17 @@ Public Class cGraph
 
             End If
             If bMoveZleg Then
-                If y > ZollMa Then y = ZollMa
-                If y < ZollMi Then y = ZollMi
+                If y > ZlegBottom Then y = ZlegBottom
+                If y < ZlegTop Then y = ZlegTop
                 i1 = Math.Max(newY1, y)
                 newY1 = Math.Min(newY1, y)
                 If i1 - newY1 >= 5 Then
                     ' The colour bar runs bottom-up, so the upper pixel newY1 gives the new
-                    ' maximum. ZmMa holds it until zScaleMIN has been computed from the old
+                    ' maximum. zNewMax holds it until zScaleMIN has been computed from the old
                     ' maximum.
-                    ZmMa = (ZollMa - newY1) * (zScaleMAX - zScaleMIN) / (ZollMa - ZollMi) + zScaleMIN
-                    zScaleMIN = (ZollMa - i1) * (zScaleMAX - zScaleMIN) / (ZollMa - ZollMi) + zScaleMIN
-                    zScaleMAX = ZmMa
+                    zNewMax = (ZlegBottom - newY1) * (zScaleMAX - zScaleMIN) / (ZlegBottom - ZlegTop) + zScaleMIN
+                    zScaleMIN = (ZlegBottom - i1) * (zScaleMAX - zScaleMIN) / (ZlegBottom - ZlegTop) + zScaleMIN
+                    zScaleMAX = zNewMax
                     If zScaleMAX = zScaleMIN Then
                         zScaleMAX = zScaleMAX + 5
                     End If
@@ -489,28 +489,28 @@ Public Class cGraph
     ''' place.
     ''' </summary>
     Public Sub ZoomCol(ByVal yAbs As Integer, ByVal ZoomIn As Boolean)
-        Dim xDelta As Single
-        Dim y0 As Integer = 10
+        Dim zDelta As Single
+        Dim yTop As Integer = 10
         Dim y1of As Integer = 30
         Dim y2 As Integer = yMAX - 10
         Dim MyZR As Single
 
         ' Pixel offsets into the bar, which starts at 40 (10 + 30) and ends at yMAX-10. Example:
         ' yMAX 350 with the cursor at y 190 gives MyZR = 150 / 300 = 0.5.
-        yAbs = yAbs - y0 - y1of
-        y2 = y2 - y0 - y1of
+        yAbs = yAbs - yTop - y1of
+        y2 = y2 - yTop - y1of
 
         MyZR = yAbs / y2
 
-        xDelta = (zScaleMAX - zScaleMIN) / 10
+        zDelta = (zScaleMAX - zScaleMIN) / 10
         If ZoomIn Then
             ' MyZR is counted from the top, where the maximum is, so the maximum moves by MyZR and
             ' the minimum by 1 - MyZR.
-            zScaleMIN = zScaleMIN + 2 * (1 - MyZR) * xDelta
-            zScaleMAX = zScaleMAX - 2 * (MyZR) * xDelta
+            zScaleMIN = zScaleMIN + 2 * (1 - MyZR) * zDelta
+            zScaleMAX = zScaleMAX - 2 * (MyZR) * zDelta
         Else
-            zScaleMIN = zScaleMIN - 2 * (1 - MyZR) * xDelta
-            zScaleMAX = zScaleMAX + 2 * (MyZR) * xDelta
+            zScaleMIN = zScaleMIN - 2 * (1 - MyZR) * zDelta
+            zScaleMAX = zScaleMAX + 2 * (MyZR) * zDelta
         End If
     End Sub
 
@@ -821,10 +821,10 @@ Public Class cGraph
         Dim c As Integer
         Dim z As Single
         Dim zRange() As Single
-        Dim zInterval() As Single
+        Dim zIdev() As Single
 
         ReDim zRange(3)
-        ReDim zInterval(3)
+        ReDim zIdev(3)
 
         ' Wr is the z span per wanted tick. The loop finds the largest power of ten not above it
         ' (starting at 10^10). The nearest of 1, 2.5, 5 and 10 times that power becomes the
@@ -841,48 +841,46 @@ Public Class cGraph
         zRange(3) = CSng(10.0 * 10 ^ m)
 
         For i = 0 To 3
-            zInterval(i) = Math.Abs(Wr - zRange(i))
+            zIdev(i) = Math.Abs(Wr - zRange(i))
         Next i
 
-        Dim MinInt As Single = zInterval(0)
+        Dim MinInt As Single = zIdev(0)
         Dim MinIVal As Single = zRange(0)
         For i = 1 To 3
-            If zInterval(i) < MinInt Then
-                MinInt = zInterval(i)
+            If zIdev(i) < MinInt Then
+                MinInt = zIdev(i)
                 MinIVal = zRange(i)
             End If
         Next
         Dim zInt As Single = MinIVal
-        Dim UpperLim As Single = RoundToValue(MyzScaleMIN, zInt, False)
-        Dim UpperLimStr As String
-        UpperLimStr = zInt.ToString
+        Dim zTick As Single = RoundToValue(MyzScaleMIN, zInt, False)
+        Dim zIntStr As String
+        zIntStr = zInt.ToString
         ' The decimal count is the number of characters after DecString in the interval's text,
         ' e.g. 1 for 2.5 and 0 for 5.
-        Dim zDec As Int16 = UpperLimStr.LastIndexOf(DecString)
+        Dim zDec As Int16 = zIntStr.LastIndexOf(DecString)
         If zDec = -1 Then
             zDec = 0
         Else
-            zDec = UpperLimStr.Length - zDec - 1
+            zDec = zIntStr.Length - zDec - 1
         End If
         Dim Nformat As String
         Nformat = fNumformat(MyzScaleMIN, MyzScaleMAX, zDec)
         ' Aligns the first label to a multiple of the interval.
-        UpperLim = UpperLim - (UpperLim Mod zInt)
+        zTick = zTick - (zTick Mod zInt)
 
         Dim yAchs0 As Integer = 40
         Dim yAchs1 As Integer = yMAX - 10
 
         ' YAch grows with the value. The labels flip it (yAchs1 - YAch + yAchs0), so the maximum
         ' is at the top.
-        Dim YAch As Single = yAchs0 + (yAchs1 - yAchs0) * (UpperLim - MyzScaleMIN) / (MyzScaleMAX - MyzScaleMIN)
-        Dim RealCoord As Single
+        Dim YAch As Single = yAchs0 + (yAchs1 - yAchs0) * (zTick - MyzScaleMIN) / (MyzScaleMAX - MyzScaleMIN)
 
         Do
-            RealCoord = UpperLim
             ' Labels below the bar start are skipped. The loop runs at least once.
-            If YAch >= yAchs0 Then myGraphics.DrawString(RealCoord.ToString(Nformat), drawFont, MyForm.brushAx, xWidth - 90, yAchs1 - YAch + yAchs0 - 7)
-            UpperLim += zInt
-            YAch = yAchs0 + (yAchs1 - yAchs0) * (UpperLim - MyzScaleMIN) / (MyzScaleMAX - MyzScaleMIN)
+            If YAch >= yAchs0 Then myGraphics.DrawString(zTick.ToString(Nformat), drawFont, MyForm.brushAx, xWidth - 90, yAchs1 - YAch + yAchs0 - 7)
+            zTick += zInt
+            YAch = yAchs0 + (yAchs1 - yAchs0) * (zTick - MyzScaleMIN) / (MyzScaleMAX - MyzScaleMIN)
         Loop Until YAch > yAchs1
 
         'Z-Skala zeichnen
@@ -956,7 +954,7 @@ Public Class cGraph
         End If
 
         Wx -= Wx Mod WxInterval
-        X_1 = Wx
+        xFirstTick = Wx
         If bxGrid Then
             ux = xMIN + (xMAX - xMIN) * (Wx - MyxScaleMIN) / (MyxScaleMAX - MyxScaleMIN)
             Do
@@ -974,17 +972,17 @@ Public Class cGraph
 
     ''' <summary>
     ''' Picks the X tick interval and decimals, draws vertical grid lines every half interval plus a
-    ''' zero line, and stores the first tick in X_1 for DrawXaxis.
+    ''' zero line, and stores the first tick in xFirstTick for DrawXaxis.
     ''' </summary>
     Private Sub InitGrid_V2()
         Dim i As Int16
         Dim Wx, ux As Single
         Dim m As Single
         Dim xRange(3) As Single
-        Dim xIdev(3), xInterval As Single
+        Dim xIdev(3), xWanted As Single
         Dim MinInVal As String
         Dim xadd As Int64
-        Dim DummyLim As Single
+        Dim xInt As Single
         Dim MinInt As Single
         Dim MinIVal As Single
 
@@ -995,10 +993,10 @@ Public Class cGraph
             ' Target interval is span / xAbsch. The loop finds the largest power of ten not above
             ' it, and the nearest of 1, 2.5, 5 and 10 times it is used. Example: span 230 with 10
             ' ticks gives 23, xadd 1, and the interval 25.
-            xInterval = (MyxScaleMAX - MyxScaleMIN) / xAbsch
+            xWanted = (MyxScaleMAX - MyxScaleMIN) / xAbsch
 
             xadd = 20
-            Do Until 10 ^ xadd <= xInterval
+            Do Until 10 ^ xadd <= xWanted
                 xadd = xadd - 1
             Loop
 
@@ -1008,7 +1006,7 @@ Public Class cGraph
             xRange(3) = 10.0 * 10 ^ xadd
 
             For i = 0 To 3
-                xIdev(i) = Math.Abs(xInterval - xRange(i))
+                xIdev(i) = Math.Abs(xWanted - xRange(i))
             Next i
 
             MinInt = xIdev(0)
@@ -1019,8 +1017,8 @@ Public Class cGraph
                     MinIVal = xRange(i)
                 End If
             Next
-            DummyLim = MinIVal
-            MinInVal = DummyLim.ToString
+            xInt = MinIVal
+            MinInVal = xInt.ToString
             xDec = MinInVal.LastIndexOf(DecString)
             If xDec = -1 Then
                 xDec = 0
@@ -1031,20 +1029,20 @@ Public Class cGraph
             ' of at least 1. CInt rounds halves to even: 2.5 gives 2, and 0.25 gives 0, which
             ' becomes 1.
             If XlabelByCol Then
-                DummyLim = Math.Max(1, CInt(DummyLim))
+                xInt = Math.Max(1, CInt(xInt))
                 xDec = 0
             End If
-            sxInterval = DummyLim
-            Wx = RoundToValue(MyxScaleMIN, DummyLim, False)
+            sxInterval = xInt
+            Wx = RoundToValue(MyxScaleMIN, xInt, False)
 
         Else
             'manual settings
 
             Wx = MyxScaleMIN
-            DummyLim = sxInterval
+            xInt = sxInterval
             ' Manual interval: sxInterval is used as set. Only the decimal count is derived, and
             ' smaller spans relative to the tick count give more decimals.
-            i = (MyxScaleMAX - MyxScaleMIN) / DummyLim
+            i = (MyxScaleMAX - MyxScaleMIN) / xInt
             xDec = -5
             Do Until (Math.Abs(MyxScaleMAX - MyxScaleMIN) / m >= i) Or (m / 10 <= 0)
                 m /= 10
@@ -1056,16 +1054,16 @@ Public Class cGraph
 
         ' VB Mod keeps the sign of Wx, so this truncates toward zero. With interval 5, 7 becomes 5
         ' and -7 becomes -5.
-        Wx -= Wx Mod DummyLim
+        Wx -= Wx Mod xInt
         ' DrawXaxis starts its ticks here, so grid lines and labels stay aligned.
-        X_1 = Wx
+        xFirstTick = Wx
         If bxGrid Then
             ux = CSng(xMIN + (xMAX - xMIN) * (Wx - MyxScaleMIN) / (MyxScaleMAX - MyxScaleMIN))
             Do
                 If ux >= xMIN Then myGraphics.DrawLine(MyForm.penGrid, ux, 10 + 1, ux, yMAX - 1)
                 ' Grid lines every half interval; DrawXaxis puts ticks and labels every full
                 ' interval.
-                Wx = Wx + DummyLim / 2
+                Wx = Wx + xInt / 2
                 ux = CSng(Math.Round(xMIN + (xMAX - xMIN) * (Wx - MyxScaleMIN) / (MyxScaleMAX - MyxScaleMIN), 0, MidpointRounding.AwayFromZero))
             Loop Until ux > xMAX
         End If
@@ -1078,26 +1076,25 @@ Public Class cGraph
     End Sub
 
     ''' <summary>
-    ''' Ticks and labels under the plot, from X_1 in steps of sxInterval, with the unit centred
+    ''' Ticks and labels under the plot, from xFirstTick in steps of sxInterval, with the unit centred
     ''' below.
     ''' </summary>
     Private Sub DrawXaxis()
-        Dim RealCoord As Single
         Dim ux As Single
-        Dim SkalierteX As Single
+        Dim LabelWidth As Single
         Dim Nformat As String
         Dim MyFirstPrint, MyDoublePrint As Boolean
 
         Nformat = fNumformat(MyxScaleMIN, MyxScaleMAX, xDec)
 
-        Dim Wx As Single = X_1
+        Dim Wx As Single = xFirstTick
         ux = CSng(xMIN + (xMAX - xMIN) * (Wx - MyxScaleMIN) / (MyxScaleMAX - MyxScaleMIN))
 
-        SkalierteX = myGraphics.MeasureString(Wx.ToString(Nformat), drawFont).Width
+        LabelWidth = myGraphics.MeasureString(Wx.ToString(Nformat), drawFont).Width
         ' When a label plus 5 px is wider than the tick spacing, only every second tick is
         ' labelled. Example: plot 600 px, span 300 and interval 25 give 50 px per tick, so a 48 px
         ' label (53 > 50) alternates.
-        If SkalierteX + 5 > (xMAX - xMIN) * sxInterval / (MyxScaleMAX - MyxScaleMIN) Then
+        If LabelWidth + 5 > (xMAX - xMIN) * sxInterval / (MyxScaleMAX - MyxScaleMIN) Then
             MyDoublePrint = True
         Else
             MyDoublePrint = False
@@ -1106,14 +1103,13 @@ Public Class cGraph
         MyFirstPrint = True
 
         Do
-            RealCoord = Wx
             If ux >= xMIN Then
                 myGraphics.DrawLine(MyForm.penAxis, ux, yMAX - 6, ux, yMAX)
                 If MyFirstPrint Then
                     If XlabelByCol Then
-                        myGraphics.DrawString(GetXlabel(RealCoord), drawFont, MyForm.brushAx, ux, yMAX + 5, StrFmtC)
+                        myGraphics.DrawString(GetXlabel(Wx), drawFont, MyForm.brushAx, ux, yMAX + 5, StrFmtC)
                     Else
-                        myGraphics.DrawString(RealCoord.ToString(Nformat), drawFont, MyForm.brushAx, ux, yMAX + 5, StrFmtC)
+                        myGraphics.DrawString(Wx.ToString(Nformat), drawFont, MyForm.brushAx, ux, yMAX + 5, StrFmtC)
                     End If
                 End If
                 If MyDoublePrint Then MyFirstPrint = Not MyFirstPrint
@@ -1153,7 +1149,7 @@ Public Class cGraph
     ''' </summary>
     Public Sub SetXYZminmax()
         Dim i As Int16
-        Dim first_l, first_ly, first_ry As Boolean
+        Dim first_x, first_ly, first_ry As Boolean
 
         sXmi = 0.0
         sXma = 0.0
@@ -1162,15 +1158,15 @@ Public Class cGraph
         sYRmi = 0.0
         sYRma = 0.0
 
-        first_l = True
+        first_x = True
         first_ly = True
         first_ry = True
 
         For i = 1 To 6
 
             If Channels(i).Active Then
-                If first_l Then
-                    first_l = False
+                If first_x Then
+                    first_x = False
                     sXmi = Channels(i).xVmin
                     sXma = Channels(i).xVmax
                 Else
@@ -1235,7 +1231,7 @@ Public Class cGraph
     ''' Returns this graph's ID if it is the only one or the cursor is over it. Otherwise it returns
     ''' the graph whose CursInPic is True, or -1 if there is none.
     ''' </summary>
-    Private Function AcitveFormID() As Integer
+    Private Function ActiveFormID() As Integer
         If GFORMS.Count = 1 OrElse MyForm.CursInPic() Then Return MyID
 
         For Each CGF As KeyValuePair(Of Integer, F_Graph) In GFORMS
@@ -1271,8 +1267,7 @@ Public Class cGraph
             If ylAxArea Then Return tArea.ylAxis
             If ZlegArea Then Return tArea.zLeg
             If yrAxArea Then Return tArea.yrAxis
-            ' Returning Nothing from an enum function gives the enum's zero value.
-            Return Nothing
+            Return tArea.None
         End If
     End Function
 
@@ -1694,9 +1689,9 @@ Public Class cGraph
     ''' Example: bar 300 px, span 60, and a drag of 30 px add 6 to both limits.
     ''' </summary>
     Private Sub ColScaleMove(ByVal Delta As Int16)
-        Dim ZNull, zDelta As Single
-        ZNull = zScaleMAX - zScaleMIN
-        zDelta = ZNull * Delta / (yMAX - 10 - 40)
+        Dim zSpan, zDelta As Single
+        zSpan = zScaleMAX - zScaleMIN
+        zDelta = zSpan * Delta / (yMAX - 10 - 40)
         zScaleMAX += zDelta
         zScaleMIN += zDelta
     End Sub
@@ -1722,7 +1717,7 @@ Public Class cGraph
     ''' receives the following wheel events.
     ''' </summary>
     Public Sub PicWheel(ByVal x As Integer, ByVal y As Integer, ByVal wDelta As Integer)
-        Dim ActID As Integer = AcitveFormID()
+        Dim ActID As Integer = ActiveFormID()
 
         If ActID <> MyID Then
             If Not ActID < 0 Then
@@ -1787,12 +1782,12 @@ Public Class cGraph
         If bMoveLeft Then
             Guide.ylSet = True
             ' Pixel to value: y = 10 gives the upper bound and y = yMAX gives yScaleMIN.
-            Guide.ylVal = yLeft(False) - (y - 10) * (yLeft(False) - yLeft.yScaleMIN) / (yMAX - 10)
+            Guide.ylVal = yLeft.yScaleMAX - (y - 10) * (yLeft.yScaleMAX - yLeft.yScaleMIN) / (yMAX - 10)
         End If
 
         If bMoveRight Then
             Guide.yrSet = True
-            Guide.yrVal = yRight(False) - (y - 10) * (yRight(False) - yRight.yScaleMIN) / (yMAX - 10)
+            Guide.yrVal = yRight.yScaleMAX - (y - 10) * (yRight.yScaleMAX - yRight.yScaleMIN) / (yMAX - 10)
         End If
 
         Guide.ShowCoords = LastGuideShowCoords
@@ -1869,16 +1864,16 @@ Public Class cGraph
     ''' </summary>
     Public Sub ClearAllGuides()
         If Synced Then
-            For Each Guid As cGuide In Guides
-                SyncGuideDelSend(Guid.ID)
+            For Each Guide As cGuide In Guides
+                SyncGuideDelSend(Guide.ID)
             Next
         End If
         Guides.Clear()
     End Sub
 
     Private Sub DrawGuides()
-        For Each Guid As cGuide In Guides
-            Guid.Draw()
+        For Each Guide As cGuide In Guides
+            Guide.Draw()
         Next
     End Sub
 
@@ -1937,7 +1932,7 @@ Public Class cGraph
         Dim yAch, xAch As Single
         Dim xVal As Integer
         Dim sTxt As String
-        Dim yStr As String
+        Dim xStr As String
 
         If Xmode Then
             xAch = (x - xMIN) * (MyxScaleMAX - MyxScaleMIN) / (xMAX - xMIN) + MyxScaleMIN
@@ -1947,30 +1942,30 @@ Public Class cGraph
         End If
 
         If x > xMIN And x < xMAX Then
-            If Xmode Then yStr = xAch.ToString Else yStr = xVal.ToString
-            MyTextSize = myGraphics.MeasureString(yStr, drawFont)
-            myGraphics.FillRectangle(MyForm.brushLeg, CSng(x + 1), CSng(yMAX - 15), CSng(MyTextSize.Width), CSng(MyTextSize.Height)) 'Beschriftungsfeld
+            If Xmode Then xStr = xAch.ToString Else xStr = xVal.ToString
+            MyTextSize = myGraphics.MeasureString(xStr, drawFont)
+            myGraphics.FillRectangle(MyForm.brushLeg, CSng(x + 1), CSng(yMAX - 15), MyTextSize.Width, MyTextSize.Height) 'Beschriftungsfeld
 
-            myGraphics.DrawString(yStr, drawFont, MyForm.brushPV, CSng(x), CSng(yMAX - 15), StrFmtL)
+            myGraphics.DrawString(xStr, drawFont, MyForm.brushPV, CSng(x), CSng(yMAX - 15), StrFmtL)
         End If
 
         If y > 10 And y < yMAX And x < xWidth - 102 Then
             Dim yMinX As Single
             If yLeft.Count > 0 Then
                 yMinX = yLeft.yScaleMIN
-                yAch = yLeft(False) - (y - 10) * (yLeft(False) - yMinX) / (yMAX - 10)
+                yAch = yLeft.yScaleMAX - (y - 10) * (yLeft.yScaleMAX - yMinX) / (yMAX - 10)
                 sTxt = yAch.ToString
                 MyTextSize = myGraphics.MeasureString(sTxt, drawFont)
-                myGraphics.FillRectangle(MyForm.brushLeg, CSng(xMIN + 1), CSng(y + 1), CSng(MyTextSize.Width), CSng(MyTextSize.Height)) 'Beschriftungsfeld
+                myGraphics.FillRectangle(MyForm.brushLeg, CSng(xMIN + 1), CSng(y + 1), MyTextSize.Width, MyTextSize.Height) 'Beschriftungsfeld
                 myGraphics.DrawString(sTxt, drawFont, MyForm.brushPV, CSng(xMIN + 1), CSng(y), StrFmtL)
             End If
 
             If yRight.Count > 0 Then
                 yMinX = yRight.yScaleMIN
-                yAch = yRight(False) - (y - 10) * (yRight(False) - yMinX) / (yMAX - 10)
+                yAch = yRight.yScaleMAX - (y - 10) * (yRight.yScaleMAX - yMinX) / (yMAX - 10)
                 sTxt = yAch.ToString
                 MyTextSize = myGraphics.MeasureString(sTxt, drawFont)
-                myGraphics.FillRectangle(MyForm.brushLeg, CSng(xMAX - 1 - MyTextSize.Width), CSng(y + 1), CSng(MyTextSize.Width), CSng(MyTextSize.Height)) 'Beschriftungsfeld
+                myGraphics.FillRectangle(MyForm.brushLeg, CSng(xMAX - 1 - MyTextSize.Width), CSng(y + 1), MyTextSize.Width, MyTextSize.Height) 'Beschriftungsfeld
                 myGraphics.DrawString(sTxt, drawFont, MyForm.brushPV, CSng(xMAX - 1), CSng(y), StrFmtR)
             End If
         End If
@@ -2007,28 +2002,28 @@ Public Class cGraph
         ' Same as SyncXsend, for the left Y axis.
         If Not YLsynched Then Exit Sub
         For Each SGraph As KeyValuePair(Of Integer, cGraph) In SyncGraphsYL
-            If Not SGraph.Key = MyID Then SGraph.Value.SyncYLrec(yLeft.yScaleMIN, yLeft(False))
+            If Not SGraph.Key = MyID Then SGraph.Value.SyncYLrec(yLeft.yScaleMIN, yLeft.yScaleMAX)
         Next
     End Sub
 
     Public Sub SyncYRsend()
         If Not YRsynched Then Exit Sub
         For Each SGraph As KeyValuePair(Of Integer, cGraph) In SyncGraphsYR
-            If Not SGraph.Key = MyID Then SGraph.Value.SyncYRrec(yRight.yScaleMIN, yRight(False))
+            If Not SGraph.Key = MyID Then SGraph.Value.SyncYRrec(yRight.yScaleMIN, yRight.yScaleMAX)
         Next
     End Sub
 
     Public Sub SyncYLrec(ByVal yScaleMIN As Single, ByVal yScaleMAX As Single)
         DrawAllDelayed()
         yLeft.yScaleMIN(True) = yScaleMIN
-        yLeft(True) = yScaleMAX
+        yLeft.yScaleMAX(True) = yScaleMAX
         DrawAll()
     End Sub
 
     Public Sub SyncYRrec(ByVal yScaleMIN As Single, ByVal yScaleMAX As Single)
         DrawAllDelayed()
         yRight.yScaleMIN(True) = yScaleMIN
-        yRight(True) = yScaleMAX
+        yRight.yScaleMAX(True) = yScaleMAX
         DrawAll()
     End Sub
 
@@ -2049,8 +2044,8 @@ Public Class cGraph
     Public Sub SyncMPIsend(ByVal x As Single, ByVal y As Single)
         Dim Xval, YLval, YRval As Single
         Xval = (x - xMIN) * (xScaleMAX() - xScaleMIN()) / (xMAX - xMIN) + xScaleMIN()
-        If yLeft.Count > 0 Then YLval = yLeft(False) - ((y - 10) * (yLeft(False) - yLeft.yScaleMIN) / (yMAX - 10)) Else YLval = 0
-        If yRight.Count > 0 Then YRval = yRight(False) - ((y - 10) * (yRight(False) - yRight.yScaleMIN) / (yMAX - 10)) Else YRval = 0
+        If yLeft.Count > 0 Then YLval = yLeft.yScaleMAX - ((y - 10) * (yLeft.yScaleMAX - yLeft.yScaleMIN) / (yMAX - 10)) Else YLval = 0
+        If yRight.Count > 0 Then YRval = yRight.yScaleMAX - ((y - 10) * (yRight.yScaleMAX - yRight.yScaleMIN) / (yMAX - 10)) Else YRval = 0
 
         For Each GF As KeyValuePair(Of Integer, F_Graph) In GFORMS
             If Not GF.Key = MyID Then
@@ -2067,12 +2062,12 @@ Public Class cGraph
     Public Sub SyncMPIrec(ByVal Xval As Single, ByVal YLval As Single, ByVal YRval As Single, ByVal SenderXsync As Boolean, ByVal SenderYLsync As Boolean, ByVal SenderYRsync As Boolean)
 
         Dim i As Int16
-        Dim MylinRec, MylinArGr, RecXsynch, RecYLsynch, RecYRsynch As Boolean
+        Dim bPickLeft, bPickRight, RecXsynch, RecYLsynch, RecYRsynch As Boolean
         Dim myPickValMode, myPickValModeR As tPickValMode
         myPickValMode = tPickValMode.Normal
         myPickValModeR = tPickValMode.Normal
-        MylinRec = True
-        MylinArGr = True
+        bPickLeft = True
+        bPickRight = True
 
         If Not (MyForm.bMPIguidelines Or MyForm.bMPIpickVal) Then Exit Sub
         'Calculate X Pixels
@@ -2087,7 +2082,7 @@ Public Class cGraph
         'Calculate left y-Pixels
         Dim yLint As Integer
         If YLsynched And SenderYLsync And yLeft.Count > 0 Then
-            yLint = fRund(yMAX - ((yMAX - 10) * (YLval - yLeft.yScaleMIN) / (yLeft(False) - yLeft.yScaleMIN)))
+            yLint = fRund(yMAX - ((yMAX - 10) * (YLval - yLeft.yScaleMIN) / (yLeft.yScaleMAX - yLeft.yScaleMIN)))
             If yLint > 10 And yLint < yMAX Then RecYLsynch = True Else RecYLsynch = False
         Else
             yLint = yMAX + 1
@@ -2096,7 +2091,7 @@ Public Class cGraph
         'Calculate right y-Pixels
         Dim yRint As Integer
         If YRsynched And SenderYRsync And yRight.Count > 0 Then
-            yRint = fRund(yMAX - ((yMAX - 10) * (YRval - yRight.yScaleMIN) / (yRight(False) - yRight.yScaleMIN)))
+            yRint = fRund(yMAX - ((yMAX - 10) * (YRval - yRight.yScaleMIN) / (yRight.yScaleMAX - yRight.yScaleMIN)))
             If yRint > 10 And yRint < yMAX Then RecYRsynch = True Else RecYRsynch = False
         Else
             yRint = yMAX + 1
@@ -2116,7 +2111,7 @@ Public Class cGraph
             If RecXsynch Then
                 myPickValMode = tPickValMode.Xonly
             Else
-                MylinRec = False
+                bPickLeft = False
             End If
         End If
 
@@ -2131,7 +2126,7 @@ Public Class cGraph
             If RecXsynch Then
                 myPickValModeR = tPickValMode.Xonly
             Else
-                MylinArGr = False
+                bPickRight = False
             End If
         End If
 
@@ -2140,9 +2135,9 @@ Public Class cGraph
             For i = 1 To 6
                 If Channels(i).Active Then
                     If Channels(i).AxisLeft Then
-                        If MylinRec Then Channels(i).PickValue(xInt, yLint, myPickValMode)
+                        If bPickLeft Then Channels(i).PickValue(xInt, yLint, myPickValMode)
                     Else
-                        If MylinArGr Then Channels(i).PickValue(xInt, yRint, myPickValModeR)
+                        If bPickRight Then Channels(i).PickValue(xInt, yRint, myPickValModeR)
                     End If
                 End If
             Next
@@ -2482,8 +2477,7 @@ Public Class cGraph
 #Region "<LogPath>"
 
     ''' <summary>
-    ''' Returns 0 when there is no channel and no guide. With no channel but guides, -(-1 + 1) also
-    ''' evaluates to 0.
+    ''' Returns 0 when there is no channel and no guide: the guide part then gives -(-1 + 1).
     ''' </summary>
     Private Function GetNearestChOrGd(ByVal xi As Integer, ByVal yi As Integer, ByVal ChOnly As Boolean) As Int16
         'Retuns Nr of Nearest Channels
@@ -2518,16 +2512,16 @@ Public Class cGraph
             ' wins.
             For i = 6 To 1 Step -1
                 If Channels(i).Active Then
-                    ' In pick mode, the first DelaunyEnabled channel found (highest number) is
+                    ' In pick mode, the first DelaunayEnabled channel found (highest number) is
                     ' returned at once.
-                    If ChOnly AndAlso Channels(i).DelaunyEnabled Then Return i
+                    If ChOnly AndAlso Channels(i).DelaunayEnabled Then Return i
                     If MyMinCh = 0 Then
                         MyMinCh = i
                         MinDist = Channels(i).GetDistance(xi, yi)
                     Else
                         Distance = Channels(i).GetDistance(xi, yi)
                         If Distance < MinDist Then
-                            MyMinCh = CShort(i)
+                            MyMinCh = i
                             MinDist = Distance
                         End If
                     End If
@@ -2602,14 +2596,14 @@ Public Class cGraph
         ' A Y value is stored only for sides with channels; the other stays empty.
         If yLeft.Count > 0 Then
             yMinX = yLeft.yScaleMIN
-            yVal = yLeft(False)
+            yVal = yLeft.yScaleMAX
             ym = yVal - (y - 10) * (yVal - yMinX) / (yMAX - 10)
             mLP.YLval = ym
         End If
 
         If yRight.Count > 0 Then
             yMinX = yRight.yScaleMIN
-            yVal = yRight(False)
+            yVal = yRight.yScaleMAX
             ym = yVal - (y - 10) * (yVal - yMinX) / (yMAX - 10)
             mLP.YRval = ym
         End If
@@ -2666,18 +2660,18 @@ Public Class cGraph
         For Each Log0 In LogPath
             xm = fRund(xMIN + (xMAX - xMIN) * (Log0.Xval - MyxScaleMIN) / (MyxScaleMAX - MyxScaleMIN))
             If yLeft.Count > 0 AndAlso Log0.YLval.HasValue Then
-                ym = fRund(yMAX - (yMAX - 10) * (Log0.YLval - yLeft.yScaleMIN) / (yLeft(False) - yLeft.yScaleMIN))
+                ym = fRund(yMAX - (yMAX - 10) * (Log0.YLval - yLeft.yScaleMIN) / (yLeft.yScaleMAX - yLeft.yScaleMIN))
                 myGraphics.FillRectangle(MyForm.brushPV, xm - 2, ym - 2, 4, 4)
             End If
             If yRight.Count > 0 AndAlso Log0.YRval.HasValue Then
-                ym = fRund(yMAX - (yMAX - 10) * (Log0.YRval - yRight.yScaleMIN) / (yRight(False) - yRight.yScaleMIN))
+                ym = fRund(yMAX - (yMAX - 10) * (Log0.YRval - yRight.yScaleMIN) / (yRight.yScaleMAX - yRight.yScaleMIN))
                 myGraphics.FillRectangle(MyForm.brushPV, xm - 2, ym - 2, 4, 4)
             End If
         Next
 
         If yLeft.Count > 0 Then
             yMinX = yLeft.yScaleMIN
-            yMaxX = yLeft(False)
+            yMaxX = yLeft.yScaleMAX
             ' Lines join consecutive entries only. Both need a value on this axis and the same
             ' PathID, so a new PathID breaks the line.
             For i = 1 To LogPathDim
@@ -2698,7 +2692,7 @@ Public Class cGraph
 
         If yRight.Count > 0 Then
             yMinX = yRight.yScaleMIN
-            yMaxX = yRight(False)
+            yMaxX = yRight.yScaleMAX
             For i = 1 To LogPathDim
                 Dim dummy(1) As Single?
                 dummy(0) = LogPath(i).YRval
@@ -2746,12 +2740,12 @@ Public Class cGraph
 
         Dim stL, stR As New List(Of String)
         Dim xp1, yp1 As Single
-        Dim yp2, yp3 As Integer
-        Dim TxL1, TxLGes, TxL2, da As Integer
+        Dim xp2, yp3 As Integer
+        Dim TxLGes, TxL2, da As Integer
 
         'Graph left Area
         'Get Pixel positions of current point and the old point, in order to draw the connecting-line
-        yp2 = fRund(xMIN + (xMAX - xMIN) * (p1.Xval - MyxScaleMIN) / (MyxScaleMAX - MyxScaleMIN))
+        xp2 = fRund(xMIN + (xMAX - xMIN) * (p1.Xval - MyxScaleMIN) / (MyxScaleMAX - MyxScaleMIN))
         ' Cursor X as a value, used for the Δ texts.
         xp1 = CSng((x - xMIN) / (xMAX - xMIN) * (MyxScaleMAX - MyxScaleMIN) + MyxScaleMIN)
 
@@ -2760,9 +2754,9 @@ Public Class cGraph
             dummy(0) = p1.YLval
             If Not ValIsNothing(dummy) Then
                 stL.Add("Δx= " & Math.Abs(xp1 - p1.Xval).ToString)
-                yp3 = fRund(yMAX - (yMAX - 10) * (p1.YLval - yLeft.yScaleMIN) / (yLeft(False) - yLeft.yScaleMIN))
-                yp1 = CSng(yLeft(False) - ((y - 10) / (yMAX - 10) * (yLeft(False) - yLeft.yScaleMIN)))
-                myGraphics.DrawLine(MyForm.penPV, yp2, yp3, x, y)
+                yp3 = fRund(yMAX - (yMAX - 10) * (p1.YLval - yLeft.yScaleMIN) / (yLeft.yScaleMAX - yLeft.yScaleMIN))
+                yp1 = CSng(yLeft.yScaleMAX - ((y - 10) / (yMAX - 10) * (yLeft.yScaleMAX - yLeft.yScaleMIN)))
+                myGraphics.DrawLine(MyForm.penPV, xp2, yp3, x, y)
                 stL.Add("Δyl= " & Math.Abs(CType(yp1 - p1.YLval, Single)).ToString)
                 stL.Add(" ")
                 stL.Add("Δxyl= " & CSng(((yp1 - p1.YLval) ^ 2 + (xp1 - p1.Xval) ^ 2) ^ 0.5).ToString)
@@ -2791,9 +2785,9 @@ Public Class cGraph
             dummy(0) = p1.YRval
             If Not ValIsNothing(dummy) Then
                 stR.Add("Δx= " & Math.Abs(xp1 - p1.Xval).ToString)
-                yp3 = fRund(yMAX - (yMAX - 10) * (p1.YRval - yRight.yScaleMIN) / (yRight(False) - yRight.yScaleMIN))
-                yp1 = CSng(yRight(False) - ((y - 10) / (yMAX - 10) * (yRight(False) - yRight.yScaleMIN)))
-                myGraphics.DrawLine(MyForm.penPV, yp2, yp3, x, y)
+                yp3 = fRund(yMAX - (yMAX - 10) * (p1.YRval - yRight.yScaleMIN) / (yRight.yScaleMAX - yRight.yScaleMIN))
+                yp1 = CSng(yRight.yScaleMAX - ((y - 10) / (yMAX - 10) * (yRight.yScaleMAX - yRight.yScaleMIN)))
+                myGraphics.DrawLine(MyForm.penPV, xp2, yp3, x, y)
                 stR.Add("Δyr= " & Math.Abs(CType(yp1 - p1.YRval, Single)).ToString)
                 stR.Add(" ")
                 stR.Add("Δxyr= " & CSng(((yp1 - p1.YRval) ^ 2 + (xp1 - p1.Xval) ^ 2) ^ 0.5).ToString)
@@ -2822,10 +2816,9 @@ Public Class cGraph
             For i = 0 To dLines
                 TxLGes = Math.Max(TxLGes, myGraphics.MeasureString(stL(i), drawFont).Width)
             Next
-            TxL1 = TxLGes
             ' Box height is rows x 15 px plus 8 px padding.
             da = (dLines + 1) * 15 + 8
-            myGraphics.FillRectangle(MyForm.brushLeg, xMIN, yMAX - da, TxL1, da)
+            myGraphics.FillRectangle(MyForm.brushLeg, xMIN, yMAX - da, TxLGes, da)
             For i = 0 To dLines
                 myGraphics.DrawString(stL(i), drawFont, MyForm.brushAx, xMIN, yMAX - 5 - (dLines + 1 - i) * 15)
             Next

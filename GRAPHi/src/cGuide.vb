@@ -52,8 +52,8 @@ Public Class cGuide 'Guides
     Public Function GetDistance(ByVal xi As Integer, ByVal yi As Integer, ByVal LeftOn As Boolean, ByVal RightOn As Boolean) As Single 'return the distance from a point in pixel() to the guide
         Dim Dist, V, Vr As Single
         Dim i As Integer
-        Dim DrawLeft As Boolean = ylSet And LeftOn
-        Dim DrawRight As Boolean = yrSet And RightOn
+        Dim UseLeft As Boolean = ylSet And LeftOn
+        Dim UseRight As Boolean = yrSet And RightOn
         If xSet Then
             ' Example: with xMIN 50, xMAX 550, a scale of 0 to 100 and xVal 25, this gives 50 +
             ' 500 * 0.25 = 175 px.
@@ -62,7 +62,7 @@ Public Class cGuide 'Guides
         Else
             Dist = 10
         End If
-        If DrawLeft Then
+        If UseLeft Then
             ' The plot spans pixel 10 at the top down to yMAX, and larger values sit higher.
             ' Example: with yMAX 410, a scale of 0 to 200 and ylVal 50, this gives 410 - 400 *
             ' 0.25 = 310 px.
@@ -71,7 +71,7 @@ Public Class cGuide 'Guides
         Else
             V = 10
         End If
-        If DrawRight Then
+        If UseRight Then
             i = Math.Round(MyGraph.yMAX - (MyGraph.yMAX - 10) * (yrVal - MyGraph.yRight.yScaleMIN) / (MyGraph.yRight.yScaleMAX - MyGraph.yRight.yScaleMIN), 0, MidpointRounding.AwayFromZero)
             Vr = Math.Abs(i - yi) / (MyGraph.yMAX - 10)
         Else

@@ -69,22 +69,6 @@ Public Class cyAxis
         End Set
     End Property
 
-    ''' <summary>The upper bound, the same as yScaleMAX.</summary>
-    Default Public Property Item(ByVal LockOvrwrte As Boolean) As Single
-        Get
-            Return yScaleMAX(LockOvrwrte)
-        End Get
-        Set(ByVal value As Single)
-            yScaleMAX(LockOvrwrte) = value
-        End Set
-    End Property
-
-    Public ReadOnly Property YVal As Single
-        Get
-            Return yScMAX
-        End Get
-    End Property
-
     Public Property yScaleMIN(Optional ByVal LockOvrwrte As Boolean = False) As Single
         Get
             Return yScMIN

@@ -196,7 +196,7 @@ Public Class PlotTests
         Assert.Equal(-0.8!, G.yRight.yScaleMIN, 1) ' Fit Y: a = 0..40 plus its margins
         Assert.Equal(44.0!, G.yRight.yScaleMAX, 1)
         Assert.Equal("R", AxBut(1).Text)
-        Assert.True(C.ColByVal AndAlso C.DelaunyEnabled)
+        Assert.True(C.ColByVal AndAlso C.DelaunayEnabled)
         Assert.Equal(4, C.fColor.ColNr)
         ' c runs 1..400 plus 5 % (row 0 is empty and must not widen the range to 0).
         Assert.Equal(-18.95!, G.zScaleMIN, 1)
