@@ -94,9 +94,9 @@ Public Class F_AxisOpt
         Me.Close()
     End Sub
 
-    Private Sub F07_01_GraphOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim Interv As Boolean
-        Dim Unit As Boolean
+    Private Sub F_AxisOpt_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim AutoInt As Boolean
+        Dim AutoUnit As Boolean
 
         ' Each case only collects the two auto flags; they are applied once after the Select so
         ' the text boxes' enabled state always matches them.
@@ -106,8 +106,8 @@ Public Class F_AxisOpt
                 TBmin.Text = CStr(MyGraph.xScaleMIN)
                 TBmax.Text = CStr(MyGraph.xScaleMAX)
                 TBint.Text = CStr(MyGraph.xInterval)
-                Interv = MyGraph.xAutoInt
-                Unit = MyGraph.xAutoUnit
+                AutoInt = MyGraph.xAutoInt
+                AutoUnit = MyGraph.xAutoUnit
                 CBlines.Checked = MyGraph.xGrid
                 CBlines.Enabled = True
                 CBautoInt.Enabled = True
@@ -129,8 +129,8 @@ Public Class F_AxisOpt
                 TBmin.Text = CStr(MyGraph.yLeft.yScaleMIN)
                 TBmax.Text = CStr(MyGraph.yLeft.yScaleMAX)
                 TBint.Text = CStr(MyGraph.yLeft.Interval)
-                Interv = MyGraph.yLeft.AutoInt
-                Unit = MyGraph.yLeft.AutoUnit
+                AutoInt = MyGraph.yLeft.AutoInt
+                AutoUnit = MyGraph.yLeft.AutoUnit
                 CBlines.Checked = MyGraph.yLeft.Grid
                 CBlines.Enabled = True
                 CBautoInt.Enabled = True
@@ -143,8 +143,8 @@ Public Class F_AxisOpt
                 TBmin.Text = CStr(MyGraph.yRight.yScaleMIN)
                 TBmax.Text = CStr(MyGraph.yRight.yScaleMAX)
                 TBint.Text = CStr(MyGraph.yRight.Interval)
-                Interv = MyGraph.yRight.AutoInt
-                Unit = MyGraph.yRight.AutoUnit
+                AutoInt = MyGraph.yRight.AutoInt
+                AutoUnit = MyGraph.yRight.AutoUnit
                 CBlines.Checked = MyGraph.yRight.Grid
                 CBlines.Enabled = True
                 CBautoInt.Enabled = True
@@ -159,8 +159,8 @@ Public Class F_AxisOpt
                 TBint.Text = ""
                 ' True here keeps the interval box disabled, since the colour scale has no
                 ' interval.
-                Interv = True
-                Unit = MyGraph.zAutoUnit
+                AutoInt = True
+                AutoUnit = MyGraph.zAutoUnit
                 CBlines.Checked = False
                 CBlines.Enabled = False
                 CBautoInt.Enabled = False
@@ -172,14 +172,14 @@ Public Class F_AxisOpt
 
         ' Enabled is also set directly, because setting Checked to its current value raises no
         ' CheckedChanged event.
-        CBautoInt.Checked = Interv
-        TBint.Enabled = Not Interv
-        CbAutoUnit.Checked = Unit
-        TbUnit.Enabled = Not Unit
+        CBautoInt.Checked = AutoInt
+        TBint.Enabled = Not AutoInt
+        CbAutoUnit.Checked = AutoUnit
+        TbUnit.Enabled = Not AutoUnit
 
     End Sub
 
-    Private Sub CBx_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBautoInt.CheckedChanged
+    Private Sub CBautoInt_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBautoInt.CheckedChanged
         TBint.Enabled = Not CBautoInt.Checked
     End Sub
 

@@ -5,7 +5,7 @@ Public Class F_FieldPickerDual
     Public EventLock As Boolean
 
 
-    Private Sub F_FieldPicker_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub F_FieldPickerDual_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' Blocks the cross-axis source syncing in the SelectedIndexChanged handlers while the
         ' initial selections are restored.
         EventLock = True
@@ -66,7 +66,7 @@ Public Class F_FieldPickerDual
         GroupBoxY.Height = (Me.Height - 102) / 2
     End Sub
 
-    Private Sub F_FieldPicker_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub F_FieldPickerDual_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
         If lvFieldX.SelectedItems.Count > 0 Then
             lvFieldX.SelectedItems(0).EnsureVisible()
         End If

@@ -1,7 +1,5 @@
 Imports System.ComponentModel
 Imports System.Math
-Imports pelvotec.CollectionEx
-Imports ivtDesktop.Windows.Forms
 
 Partial Public Class F_Graph
     Inherits System.Windows.Forms.Form

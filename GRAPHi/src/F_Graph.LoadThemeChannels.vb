@@ -79,7 +79,7 @@ Partial Public Class F_Graph
         bMPIpickVal = Config.initMPIpickVal
         bMPIguidelines = Config.initMPIguidelines
         bMPIcoords = Config.initMPIcoords
-        MyGRAPH.OverScale = CSng(0.02)
+        MyGRAPH.OverScale = 0.02F
         MyGRAPH.OverScaleYfactor = 5.0F
         'Init Theme-Dialog
         ColTheme = Config.initColTheme
@@ -402,9 +402,9 @@ Partial Public Class F_Graph
         Dim iPosY As Single
         Dim iDX As Single = CSng(PicBoxChCol.Size.Width - 4)
         Dim iDY As Single
-        Dim MyImage As Graphics = Graphics.FromImage(Mypic)
+        Dim ChGraphics As Graphics = Graphics.FromImage(Mypic)
 
-        MyImage.Clear(colBG)
+        ChGraphics.Clear(colBG)
 
         iPosY = 2
         ' Six strips with 2-pixel gaps, plus a 2-pixel top margin, use 14 pixels. For example, a
@@ -417,17 +417,17 @@ Partial Public Class F_Graph
                 minFrom = New Point(iPosX, iPosY)
                 minTo = New Point(iPosX + iDX, iPosY + iDY)
                 MyBrush = New Drawing2D.LinearGradientBrush(minFrom, minTo, Color.OrangeRed, Color.LightGreen)
-                MyImage.FillRectangle(MyBrush, iPosX, iPosY, iDX, iDY)
+                ChGraphics.FillRectangle(MyBrush, iPosX, iPosY, iDX, iDY)
                 MyBrush.Dispose()
             Else
                 SomeBrush = New SolidBrush(MyGRAPH.Channels(i).Color)
-                MyImage.FillRectangle(SomeBrush, iPosX, iPosY, iDX, iDY)
+                ChGraphics.FillRectangle(SomeBrush, iPosX, iPosY, iDX, iDY)
                 SomeBrush.Dispose()
             End If
             iPosY += iDY + 2
         Next
 
-        MyImage.Dispose()
+        ChGraphics.Dispose()
         If PicBoxChCol.BackgroundImage IsNot Nothing Then PicBoxChCol.BackgroundImage.Dispose()
         PicBoxChCol.BackgroundImage = Mypic
 

@@ -486,7 +486,7 @@ Partial Public Class F_Graph
     ''' dialog opens. The timer is shared, and while bSkRunning it serves SkTick, so a pending drop
     ''' waits.
     ''' </summary>
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerFileLoad.Tick
+    Private Sub TimerFileLoad_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerFileLoad.Tick
         If bSkRunning Then
             SkTick()
         Else
@@ -671,10 +671,8 @@ Partial Public Class F_Graph
     End Sub
 
     Private Sub GraphToClipboard()
-        Dim GrImg As Image
         ' The finished graph is the picture box's background image.
-        GrImg = PictureBox1.BackgroundImage
-        Clipboard.SetImage(GrImg)
+        Clipboard.SetImage(PictureBox1.BackgroundImage)
         GraphMessage("Graph copied to clipboard.")
     End Sub
     Private Sub GraphToFile()
@@ -705,12 +703,12 @@ Partial Public Class F_Graph
     ''' count as inside.
     ''' </summary>
     Public Function CursInPic() As Boolean
-        Dim Cx As Int32 = Me.Location.X
-        Dim Cy As Int32 = Me.Location.Y
-        Dim Mx As Int32 = MousePosition.X
-        Dim My As Int32 = MousePosition.Y
-        If Mx >= Cx And My >= Cy Then
-            If Mx <= Cx + Me.Width And My <= Cy + Me.Height Then
+        Dim FormX As Int32 = Me.Location.X
+        Dim FormY As Int32 = Me.Location.Y
+        Dim MouseX As Int32 = MousePosition.X
+        Dim MouseY As Int32 = MousePosition.Y
+        If MouseX >= FormX And MouseY >= FormY Then
+            If MouseX <= FormX + Me.Width And MouseY <= FormY + Me.Height Then
                 Return True
             End If
         End If

@@ -87,22 +87,22 @@ Partial Public Class F_Graph
     End Sub
 
     Private Sub PictureBox2_MouseClick(sender As Object, e As MouseEventArgs) Handles PictureBox2.MouseClick
-        Dim i, j, Idx, Col, L, R, lMenu As Integer
+        Dim i, B, W, mX, mY, R, lMenu As Integer
         Dim FileName As String
         Dim SES As cSession
         lMenu = 10
         R = PictureBox2.Width - lMenu
-        j = PictureBox2.Height - lMenu
-        Col = e.X : L = e.Y : Idx = PictureBox2.Width
-        If Col < lMenu Or Col > R Or L < 10 Or L > j Then Exit Sub
+        B = PictureBox2.Height - lMenu
+        mX = e.X : mY = e.Y : W = PictureBox2.Width
+        If mX < lMenu Or mX > R Or mY < 10 Or mY > B Then Exit Sub
         ' Clicks above the first row (y < 70) or below y=400 are ignored. On the right side rows
         ' stop at y=370, so clicks between 370 and 400 there do nothing.
-        If L > 400 Or L < lMenu + 60 Then Exit Sub
-        If Col < Idx / 2 Then
+        If mY > 400 Or mY < lMenu + 60 Then Exit Sub
+        If mX < W / 2 Then
             For i = 0 To 10
                 ' Row i covers y up to 70+(i+1)*30, so y=135 falls in row 2 (130 <= 135 < 160).
                 ' Row 0 is the restore entry, which is why session rows use history index i-1.
-                If L < (70 + (i + 1) * 30) Then
+                If mY < (70 + (i + 1) * 30) Then
                     If i = 0 Then
                         RestoreLastSession(Me)
                     Else
@@ -125,7 +125,7 @@ Partial Public Class F_Graph
             Next
         Else
             For i = 0 To 9
-                If L < (70 + (i + 1) * 30) Then
+                If mY < (70 + (i + 1) * 30) Then
                     FileName = FileBrowser.FileHistory(i)
                     If System.IO.File.Exists(FileName) Then
                         SelectFreeSource()
@@ -148,13 +148,13 @@ Partial Public Class F_Graph
     End Sub
 
     Private Sub PictureBox2_MouseMove(sender As Object, e As MouseEventArgs) Handles PictureBox2.MouseMove
-        Dim i, j, k, lMenu, R, B, W As Integer
+        Dim i, mX, mY, lMenu, R, B, W As Integer
         Dim FileName As String
-        Dim brushL, brushS As Font
+        Dim fontS As Font
         lMenu = 10
         R = PictureBox2.Width - lMenu
         B = PictureBox2.Height - lMenu
-        j = e.X : k = e.Y
+        mX = e.X : mY = e.Y
         FileName = ""
 
         ' Redraws the clean snapshot from MainMenuStore over the working bitmap, erasing the
@@ -162,19 +162,18 @@ Partial Public Class F_Graph
         MainMenuRecall()
         W = PictureBox2.Width
         PictureBox2.Cursor = Cursors.Arrow
-        If j < lMenu Or j > R Or k < 10 Or k > B Then
+        If mX < lMenu Or mX > R Or mY < 10 Or mY > B Then
             MainMenuUpdate()
             Exit Sub
         End If
-        If k > 400 Or k < lMenu + 60 Then
+        If mY > 400 Or mY < lMenu + 60 Then
             MainMenuUpdate()
             Exit Sub
         End If
-        brushL = New Font("Courier New", 10)
-        brushS = New Font("Courier New", 8)
-        If j < W / 2 Then
+        fontS = New Font("Courier New", 8)
+        If mX < W / 2 Then
             For i = 0 To 10
-                If k < (70 + (i + 1) * 30) Then        'LEFT SIDE    RESTORE SESSION
+                If mY < (70 + (i + 1) * 30) Then        'LEFT SIDE    RESTORE SESSION
                     If i > 0 Then FileName = SessionBrowser.FileHistory(i - 1)
                     ' Empty history slots get no hand cursor and no frame; the restore row (i = 0)
                     ' has no file name, so nothing is shown in the status line.
@@ -189,7 +188,7 @@ Partial Public Class F_Graph
             Next
         Else
             For i = 0 To 9
-                If k < (70 + (i + 1) * 30) Then      'RIGHT SIDE   FILE HISTORY
+                If mY < (70 + (i + 1) * 30) Then      'RIGHT SIDE   FILE HISTORY
                     FileName = FileBrowser.FileHistory(i)
                     If FileName = "" Then Exit For
                     PictureBox2.Cursor = Cursors.Hand
@@ -202,17 +201,16 @@ Partial Public Class F_Graph
             Next
         End If
         If FileName <> "" Then
-            Dim Wcur As Integer = CInt(myGraphicsMenu.MeasureString(FileName, brushS).Width)
+            Dim Wcur As Integer = CInt(myGraphicsMenu.MeasureString(FileName, fontS).Width)
             ' Each pass drops four leading characters and adds "...", so the name shrinks by one
             ' real character per pass: "C:\data\a.csv" becomes "...ata\a.csv", then "...ta\a.csv".
             While Wcur > (W - 30)
                 FileName = "..." & Strings.Right(FileName, Len(FileName) - 4)
-                Wcur = CInt(myGraphicsMenu.MeasureString(FileName, brushS).Width)
+                Wcur = CInt(myGraphicsMenu.MeasureString(FileName, fontS).Width)
             End While
-            myGraphicsMenu.DrawString(FileName, brushS, brushPV, lMenu + 5, B - 20)
+            myGraphicsMenu.DrawString(FileName, fontS, brushPV, lMenu + 5, B - 20)
         End If
-        brushL.Dispose()
-        brushS.Dispose()
+        fontS.Dispose()
         PictureBox2.BackgroundImage = BitMapMenu
         PictureBox2.Refresh()
     End Sub

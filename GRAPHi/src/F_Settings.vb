@@ -1,5 +1,5 @@
 Public Class F_Settings
-    Private Theme1 As String
+    Private OldTheme As String
     Private OldFontS As Int16
     Private MyForm As F_Graph
     Private OldListSepp As Integer
@@ -12,7 +12,7 @@ Public Class F_Settings
         Next
     End Sub
 
-    Private Sub F_Options_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub F_Settings_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         CbLeg.Checked = MyForm.bLeg                                                        'Einstellungen übertragen
         CbLegUnits.Checked = MyForm.bLegUnit
         CbLegChSrc.Checked = MyForm.bLegSource
@@ -20,8 +20,8 @@ Public Class F_Settings
         If MyForm.bLegLabels Then RbLabel.Checked = True Else RbFileName.Checked = True
         CbFullpath.Checked = MyForm.bLegFLfull
         If CbTheme.Enabled Then
-            Theme1 = MyForm.ColTheme
-            CbTheme.SelectedItem = Theme1
+            OldTheme = MyForm.ColTheme
+            CbTheme.SelectedItem = OldTheme
         End If
         If Config.InstDraw Then CbInstDraw.SelectedIndex = 0 Else CbInstDraw.SelectedIndex = 1
         NumFontS.Value = Config.FontSize
@@ -93,9 +93,9 @@ Public Class F_Settings
 
     Public ReadOnly Property ThemeChanged() As Boolean
         Get
-            ' With no themes the combo is disabled and Theme1 is never set, so this is always
+            ' With no themes the combo is disabled and OldTheme is never set, so this is always
             ' False then.
-            Return (CbTheme.Enabled AndAlso Theme1 <> MyForm.ColTheme)
+            Return (CbTheme.Enabled AndAlso OldTheme <> MyForm.ColTheme)
         End Get
     End Property
 

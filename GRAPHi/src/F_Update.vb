@@ -36,7 +36,7 @@ Public Class F_Update
         'autosave
         Dim al As New List(Of F_Graph)
         Dim F As F_Graph
-        Dim UpUp As New ProcessStartInfo
+        Dim UpdaterStart As New ProcessStartInfo
 
         ' Save the session before anything closes, so the open graphs survive the update.
         AutoSaveSession()
@@ -48,9 +48,9 @@ Public Class F_Update
 
         'now update
         Try
-            UpUp.FileName = MyPath & "config\g-up2.exe"
-            UpUp.Arguments = """" & AppPath & """ " & App.ToString & " " & Updater.NewUpdateVersion.ToString
-            Process.Start(UpUp)
+            UpdaterStart.FileName = MyPath & "config\g-up2.exe"
+            UpdaterStart.Arguments = """" & AppPath & """ " & App.ToString & " " & Updater.NewUpdateVersion.ToString
+            Process.Start(UpdaterStart)
         Catch ex As Exception
             MsgBox("Failed to start update application", MsgBoxStyle.Critical)
             Exit Sub
