@@ -126,14 +126,11 @@ Public Class F_SrcDialog
     Private Sub F_SrcDialog_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         Dim strFiles() As String
         Dim strFile As String
-        Dim strSepp As String
 
         strFiles = (e.Data.GetData(DataFormats.FileDrop))
         strFile = strFiles.GetValue(0).ToString
 
         If strFile = "" Then Exit Sub
-
-        strSepp = Sepps(ComboBSepp.SelectedIndex)
 
         TBfile.Text = strFile
 
@@ -331,10 +328,8 @@ Public Class F_SrcDialog
 
     Private Sub Browse()
         Dim strPath As String
-        Dim xSepp As String
 
         strPath = TBfile.Text
-        xSepp = Sepps(ComboBSepp.SelectedIndex)
         If FileBrowser.OpenDialog(strPath, False, "") Then
             strPath = FileBrowser.Files(0)
             TBfile.Text = strPath
@@ -456,7 +451,7 @@ ErrorExit:
         Dim iColLast As Integer ' last line column count
         Dim iColNext As Integer ' next line column count  
         Dim sharPath As String
-        Dim MyName As String ' Extension of the File
+        Dim sExt As String ' Extension of the File
 
         Dim bHeaderLine, bUnitsLine As Boolean ' True if line is found
 
@@ -469,8 +464,8 @@ ErrorExit:
         Dim buf1 As String  ' first value
         Dim buf2 As String  ' second value
 
-        Dim bFileLenBigFile As Boolean ' True if file should be readed at all
-        Dim bFileLenOK As Boolean ' True while no data line is found
+        Dim bLenCountCancelled As Boolean ' True if the line count was cancelled
+        Dim bNoDataLine As Boolean ' True while no data line is found
 
         Dim SY As System.Globalization.CultureInfo
         SY = Nothing
@@ -481,13 +476,13 @@ ErrorExit:
 
         Dim TFP As New cFile_V3
 
-        MyName = UCase(fEXT(sPath))
+        sExt = UCase(fEXT(sPath))
         ' Preconfigs are keyed by the upper-case extension. bPreConfigured is set even when auto
         ' detection still runs, so the later load receives the preconfig either way.
-        If PreConfig.ContainsKey(MyName) Then
+        If PreConfig.ContainsKey(sExt) Then
             bPreConfigured = True
-            MyPreConfig = PreConfig.Item(MyName)
-            If Not PreConfig.Item(MyName).AutoConfig Then
+            MyPreConfig = PreConfig.Item(sExt)
+            If Not PreConfig.Item(sExt).AutoConfig Then
                 Return PreConfigLoad(sPath)
             End If
         End If
@@ -503,8 +498,8 @@ ErrorExit:
         ' Default values of all Read-Variables
         buf1 = "" : buf2 = ""
         bHeaderLine = False : bUnitsLine = False
-        bFileLenOK = True
-        bFileLenBigFile = False
+        bNoDataLine = True
+        bLenCountCancelled = False
 
         sharPath = sPath ' Setup Path
         If Not File.Exists(sharPath) Then
@@ -539,7 +534,7 @@ ErrorExit:
             iFileLen = fFileLen(sharPath, False, False)
             ' fFileLen returns -2 only when cancellation was requested during the count. That case
             ' ends as ConfigOK, asking the user for the last line.
-            bFileLenBigFile = (iFileLen = -2) 'bFileLenBigFile:=true if file should be readed at all
+            bLenCountCancelled = (iFileLen = -2)
         End If
 
         ' Tries the separators starting with the selected one, wrapping 3 to 0, until one yields a
@@ -563,7 +558,7 @@ ErrorExit:
                 iuBnd = fUbnd(MyDel) + 1 ' number of columns
 
                 If IsNum(buf1, SY) Then
-                    bFileLenOK = False
+                    bNoDataLine = False
 
                     ixMin = iTried  ' first data line
 
@@ -601,7 +596,7 @@ ErrorExit:
 
             Loop
 
-            If bFileLenOK Then
+            If bNoDataLine Then
                 TFP.Close()
 
                 iSepp = iSepp + 1
@@ -614,12 +609,12 @@ ErrorExit:
 
         Loop While iSepp <> tSepp
 
-        If bFileLenOK Then ' No data line found with any Sepp
+        If bNoDataLine Then ' No data line found with any Sepp
             GoTo CancelThis
         End If
 
         ' Determine Last Line if file is big enough
-        If (Not ReadToEnd) And (iFileLen = -1) And (Not bFileLenBigFile) Then
+        If (Not ReadToEnd) And (iFileLen = -1) And (Not bLenCountCancelled) Then
             ' This pass runs only when fFileLen returned -1, meaning it could not open the file.
             ' It reads on from the first data line and stops at the first line whose first field
             ' is not numeric.
@@ -657,7 +652,7 @@ ErrorExit:
         End If
 
         ' A known last row must not come before the first data row.
-        If (Not ReadToEnd) And (Not bFileLenBigFile) Then
+        If (Not ReadToEnd) And (Not bLenCountCancelled) Then
             If iFileLen < ixMin Then
                 GoTo CancelThis
             End If
@@ -672,7 +667,7 @@ ErrorExit:
         iCol = iuBnd
         iSeppID = iSepp
 
-        If (bFileLenBigFile) And Not (ReadToEnd) Then
+        If (bLenCountCancelled) And Not (ReadToEnd) Then
             Return tACresult.ConfigOK
         Else
             Return tACresult.AllOK
@@ -683,7 +678,7 @@ ErrorExit:
 CancelThis:
         TFP = Nothing
 
-        If (bFileLenBigFile) And Not (ReadToEnd) Then
+        If (bLenCountCancelled) And Not (ReadToEnd) Then
             Return tACresult.Failed
         Else
             iLastRow = iFileLen
@@ -790,26 +785,26 @@ ReadNext:
         End If
 
         ' Initialize Variables
-        Dim row As Integer, col As Short  ' formerly Double Variables
+        Dim row As Integer, col As Short
         Dim iHeadline As Integer = 0
         Dim iDataRow As Integer, iLastLine As Integer
         Dim iUnitsline As Integer = 0
-        Dim ipFesthead, ipFestunits, pFestDatPage As Boolean
+        Dim bHeadFound, bUnitsFound, bNoData As Boolean
         Dim irow_coln As Integer
-        Dim iVal As String
+        Dim sVal As String
         Dim icolmin As Short
         Dim icolmax As Short
 
-        iDataRow = 0 : iLastLine = 0 : iVal = ""
-        ipFesthead = False : ipFestunits = False
-        pFestDatPage = True
+        iDataRow = 0 : iLastLine = 0 : sVal = ""
+        bHeadFound = False : bUnitsFound = False
+        bNoData = True
 
         ' Initialize Worksheet
         xSH = xF.Worksheets(sXlSheet)
 
         Dim WSRange As CellRange = xSH.GetUsedCellRange(False)
 
-        Dim irowmin As Short, irowmax, k, m As Integer  ' formerly Double
+        Dim irowmin As Short, irowmax, k, m As Integer
         If WSRange Is Nothing Then GoTo ErrorExit ' Error if nothing is found
 
         irowmin = WSRange.FirstRowIndex
@@ -836,11 +831,11 @@ ReadNext:
 
 
             If irow_coln <> -1 Then  ' found value
-                iVal = xSH.Cells(row, irow_coln).Value
+                sVal = xSH.Cells(row, irow_coln).Value
 
 
-                If IsNumeric(iVal) Then
-                    pFestDatPage = False
+                If IsNumeric(sVal) Then
+                    bNoData = False
 
                     iDataRow = row
 
@@ -850,8 +845,8 @@ ReadNext:
                         For iHeadline = row - 1 To 0 Step -1
                             If Not (xSH.Cells(iHeadline, irow_coln).Value = Nothing) Then Exit For
                         Next
-                        ipFesthead = iHeadline > -1
-                        If ipFesthead Then
+                        bHeadFound = iHeadline > -1
+                        If bHeadFound Then
                             If row > 1 Then   ' file has 2 or more rows with data
                                 For m = iHeadline To row - 1
                                     ' The first cell from the header down to the data that
@@ -866,12 +861,12 @@ ReadNext:
                                             For k = iUnitsline - 1 To 0 Step -1
                                                 If xSH.Cells(k, irow_coln).Value <> Nothing Then
                                                     iHeadline = k
-                                                    ipFestunits = True
+                                                    bUnitsFound = True
                                                     Exit For
                                                 End If
                                             Next
                                         Else
-                                            ipFestunits = True
+                                            bUnitsFound = True
                                         End If
                                         Exit For
                                     End If
@@ -884,7 +879,7 @@ ReadNext:
             End If
         Loop
 
-        If pFestDatPage Then GoTo ErrorExit ' No data found at all
+        If bNoData Then GoTo ErrorExit ' No data found at all
         '-----------------------------------------------------------------------------------------
 
         iLastLine = irowmax + 1
@@ -899,8 +894,8 @@ ReadNext:
         ' With no units found this gives 1, but bHasUnits is False, so the completion handler does
         ' not write it.
         iUnitsRow = iUnitsline + 1
-        bHasHeader = ipFesthead
-        bHasUnits = ipFestunits
+        bHasHeader = bHeadFound
+        bHasUnits = bUnitsFound
         iFirstRow = iDataRow + 1
         iLastRow = iLastLine
         iCol = icolmax + 1
@@ -913,7 +908,7 @@ ErrorExit:
 
     End Function
 
-    ' * * * Module 1 : Datei Loading * * *
+    ' * * * Datei Loading * * *
     Private Function fFileLen(ByVal file As String, ByVal SkipEmptyLine As Boolean, ByVal SkipComment As Boolean) As Int32
 
         ' Check if File exists
@@ -964,7 +959,7 @@ ErrorExit:
     End Function
 
 
-    ' * * * Module 2: Status Label Text * * *
+    ' * * * Status Label Text * * *
     Private Sub StatLb(ByVal text As String)
         StatusLabel.Text = text
     End Sub
@@ -1127,7 +1122,7 @@ ErrorExit:
         Select Case BGjob
             Case tBGjob.BGload
 
-                If TBfile.Text.ToUpper = "I LIKE SNAKES" Then
+                If TBfile.Text.ToUpper = SkStr Then
                     TBfile.Text = ""
                     bSkReady = True
                     DialogResult = Windows.Forms.DialogResult.Cancel
@@ -1174,7 +1169,7 @@ ErrorExit:
                     Source(SID).ShortName = TbName.Text
                 End If
                 ' Application Status
-                LastSepp = CInt(ComboBSepp.SelectedIndex())
+                LastSepp = ComboBSepp.SelectedIndex
                 LastHasUnits = CBunits.Checked
 
             Case tBGjob.BGconfigCSV, tBGjob.BGconfigXLS, tBGjob.BGconfigCSVandLoad, tBGjob.BGconfigXLSandLoad
@@ -1231,7 +1226,7 @@ ErrorExit:
             If Success Then
                 Source(SID).Init = True
                 ' Application Status
-                LastSepp = CInt(ComboBSepp.SelectedIndex())
+                LastSepp = ComboBSepp.SelectedIndex
                 LastHasUnits = CBunits.Checked
                 FileBrowser.UpdateHistory(TBfile.Text)
 
@@ -1243,7 +1238,7 @@ ErrorExit:
                 If bAborting Then
                     StatLb("Aborted by User.")
                 ElseIf e.Error IsNot Nothing Then
-                    MsgBox("Error:  " & e.Error.Message.ToString,
+                    MsgBox("Error:  " & e.Error.Message,
                            MsgBoxStyle.Critical)
                     StatLb("Error loading file!")
                 Else

@@ -48,9 +48,9 @@ Module Mtest
         ' A restart with ENTER releases what the previous game drew with; SkExit does so on exit.
         If GF Is Nothing Then myGraphics.Dispose() : myBitmap.Dispose() : SkBitmap.Dispose() : SkDrFont.Dispose() : SkBigFont.Dispose() : SkPen.Dispose() : SkBr.Dispose()
 
-        ' Indices 0 to 500; the ring walks wrap to SkDim, so this bound must match it.
-        ReDim SkX(500)
-        ReDim SkY(500)
+        ' Indices 0 to SkDim; the ring walks wrap there.
+        ReDim SkX(SkDim)
+        ReDim SkY(SkDim)
 
         myBitmap = New Bitmap(MyForm.PictureBox1.Size.Width, MyForm.PictureBox1.Size.Height)
         myGraphics = Graphics.FromImage(myBitmap)

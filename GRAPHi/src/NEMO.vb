@@ -27,7 +27,7 @@ Public Module NEMO
         ' moves.
         tmpPreconfig.HeaderRow = 4
         tmpPreconfig.FirstRow = 5
-        tmpPreconfig.SeppID = 0 ' => Auto
+        tmpPreconfig.SeppID = 0 ' => Comma
 
         ' Each channel needs its own cChConfig; reusing one would add the same object repeatedly.
         ' NEM channels share X/Y columns, differ only in WidthByValCol, and are listed in Add
@@ -92,7 +92,7 @@ Public Module NEMO
 
         tmpPreconfig.HeaderRow = 6
         tmpPreconfig.FirstRow = 7
-        tmpPreconfig.SeppID = 0 ' => Auto
+        tmpPreconfig.SeppID = 0 ' => Comma
         ' Only the CSV layout sets StopAtE; NEM keeps the cPreConfig default.
         tmpPreconfig.StopAtE = True
 

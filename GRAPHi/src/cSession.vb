@@ -245,7 +245,7 @@ Public Class cSession
             Next
             Dim SG As cSGuide
             For Each gl As cGuide In Form.MyGRAPH.Guides
-                SG = New cSession.cSGuide
+                SG = New cSGuide
                 SG.GuideID = gl.ID
                 SG.MarkerLeftAxis = gl.MarkerLeftAxis
                 SG.MarkerStyle = gl.MarkerStyle

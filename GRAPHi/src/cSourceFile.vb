@@ -32,7 +32,7 @@ Public Class cSourceFile
         ID = MyID
         ' Mid is 1-based, hence ID + 1. ID 1 gives "A" and ID 2 gives "B", while ID 0 gets an
         ' empty label.
-        If ID = 0 Then strLabel = "" : Init = True Else strLabel = Mid("fABCDEFGHIJKLMNOPQRSTUVWXYZ", ID + 1, 1)
+        If ID = 0 Then strLabel = "" Else strLabel = Mid("fABCDEFGHIJKLMNOPQRSTUVWXYZ", ID + 1, 1)
         Init = False
         ExcelMode = False
         IsCustomSrc = CustomSrc
@@ -77,7 +77,7 @@ Public Class cSourceFile
     ''' </summary>
     Private Function LoadCSV(ReportProgr As Boolean) As Boolean
         Dim SrcFile As New cFile_V3
-        Dim StopAtE, CleanC, CheckForDecSep As Boolean
+        Dim StopAtE, CleanC, bDecIsPoint As Boolean
         Dim LineCont() As String
         Dim i, j As Integer
 
@@ -112,24 +112,24 @@ Public Class cSourceFile
             ' down, because HasUnits is False.
             UnitsRow = HeaderRow
         End If
-        ' Space-separated files are taken to use a point as decimal separator. Otherwise DefDec
+        ' Comma-separated files are taken to use a point as decimal separator. Otherwise DefDec
         ' decides: -1 follows the system, 1 means point, anything else means comma.
-        If Sepp = 0 Then 'sep is SPACE
-            CheckForDecSep = True
+        If Sepp = 0 Then 'sep is COMMA
+            bDecIsPoint = True
         Else
 
 
             If MAIN.Config.DefDec = -1 Then
-                CheckForDecSep = MAIN.DecFromSysIsPoint()
+                bDecIsPoint = MAIN.DecFromSysIsPoint()
             Else
-                CheckForDecSep = (MAIN.Config.DefDec = 1)
+                bDecIsPoint = (MAIN.Config.DefDec = 1)
             End If
         End If
         ' Conversion is only needed when the file's decimal separator differs from the system's.
         ' en-US parses "1.5" and de-DE parses "1,5".
-        If Not MAIN.DecFromSysIsPoint = CheckForDecSep Then
+        If Not MAIN.DecFromSysIsPoint = bDecIsPoint Then
             ConvCulture = True
-            If CheckForDecSep = True Then '.
+            If bDecIsPoint = True Then '.
                 SourceCulture = New System.Globalization.CultureInfo("en-US")
             Else
                 SourceCulture = New System.Globalization.CultureInfo("de-DE")

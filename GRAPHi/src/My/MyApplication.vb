@@ -9,7 +9,7 @@ Namespace My
             '------- Base config -------'
             MyPath = Path.GetDirectoryName(AppDomain.CurrentDomain.BaseDirectory) & "\"
             FB_FilHisDir = MyPath & "config\"
-            DecString = Application.Culture.NumberFormat.NumberDecimalSeparator.ToString()
+            DecString = Application.Culture.NumberFormat.NumberDecimalSeparator
 
             '------- Additional application data -------'
             lic = New pelvotec.cLicense
