@@ -105,7 +105,7 @@ Partial Public Class F_Graph
     Public Initialized As Boolean = False  ' Set to true by Main form at Manual Graph creation. Used at first launch
     ''' <summary>
     ''' A VB array bound is the upper index, so each of these four arrays has seven slots, 0 to 6,
-    ''' while six channel controls of each kind are declared above.
+    ''' while six channel controls of each kind are declared in F_Graph.Designer.vb.
     ''' </summary>
     Public ChCheckBox(6) As CheckBox
     Public ChButtons(6) As Button
