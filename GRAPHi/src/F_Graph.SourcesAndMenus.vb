@@ -596,11 +596,11 @@ Partial Public Class F_Graph
 
     Private Sub ToAllChannelsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CMsrcToAll.Click
         ' Every channel gets the selected source, including the custom source at index 0. Column
-        ' numbers are left unchanged.
+        ' numbers are left unchanged; checked channels reload their data from it.
         Dim SrcID As Integer = SourceBox.SelectedIndex
         For i As Integer = 1 To 6
             MyGRAPH.Channels(i).fYS.SID = SrcID
-            ChButtons(i).Text = CStr(MyGRAPH.Channels(i).ButName)
+            YSupdate(CShort(i), False)
         Next
         DrawAllAll()
     End Sub

@@ -112,12 +112,19 @@ Public Class PlotTests
         Assert.False(G.Channels(2).Active)
         Assert.Equal(0, G.yRight.Count)
 
-        ' "To All Channels" on source B sets every channel's Y source.
+        ' "To All Channels" on source B sets every channel's Y source, and the active channel
+        ' draws B's data (a = 100..500) until A is chosen again.
+        Dim PB As String = Path.Combine(Path.GetTempPath(), "plot_b.csv")
+        File.WriteAllLines(PB, {"t,a", "1,100", "2,300", "3,500"})
         F.SourceBox.SelectedIndex = 2
+        F.LoadFiles({PB}, True, False)
+        F.SourceBox.SelectedIndex = 2 ' the loaded item is put back in the list unselected
         F.CMsrcToAll.PerformClick()
         Assert.All(Enumerable.Range(1, 6), Sub(i) Assert.Equal(2, G.Channels(i).fYS.SID))
+        Assert.Equal(500, G.Channels(1).yVmax)
         F.SourceBox.SelectedIndex = 1
         F.CMsrcToAll.PerformClick()
+        Assert.Equal(40, G.Channels(1).yVmax)
 
         ' The colour strip: a click at channel 2's height opens the colour dialog for it.
         GRAPHiApp.OnDialog(Of Form)(Sub(D)
